@@ -1,0 +1,156 @@
+Partial Public Class DateSettingsFile
+
+	Public DataFileName As String = "日付変更保存設定2.dat"
+	Private LineCount As Integer = 0
+	Private CNSHead As String = "＊＊＊＊　　Time Stump 変更設定 Ver.120972（いじった場合の動作は保証されません）　　＊＊＊＊"
+	Private CNSEnd As String = "＊＊＊＊　　ＥＮＤ　　＊＊＊＊"
+	Private CheckResult As Integer
+	Private CNPath As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
+	Private Work1 As Integer
+	Private Work2 As Integer
+	Private Work3 As Integer
+	Private Work4 As Integer
+	Private WorkText As String
+	Private WorkFlag As Boolean
+	Private YearValue As Integer
+	Private MonthValue As Integer
+	Private DayValue As Integer
+	Private HourValue As Integer
+	Private MinuteValue As Integer
+	Private SecondValue As Integer
+
+	Public NeedsRebuild As Boolean = False
+
+	Public Sub Initialize()
+		CNPath += "\Galrero\DragDrop"
+		If Not System.IO.Directory.Exists(CNPath) Then
+			System.IO.Directory.CreateDirectory(CNPath)
+			CreatedDataFolder = True
+		End If
+
+		' DataFileName is the full path from here on, for both writing and reading.
+		DataFileName = CNPath & "\" & DataFileName
+
+		If Not System.IO.File.Exists(DataFileName) Then
+			WriteDefaultFile()
+			NeedsRebuild = True
+		End If
+
+		CNSFileOpen()
+
+		ReleaseAll()
+
+	End Sub
+
+	Public Sub WriteDefaultFile()
+
+		Dim blah As Integer
+		Work1 = 10
+		Work2 = 200
+		Work3 = 3333
+		Work4 = 44444
+		WorkText = "T E S T  D A T A"
+
+		blah = FreeFile()
+		FileOpen(blah, DataFileName, OpenMode.Output)
+		PrintLine(blah, CNSHead)
+
+		YearValue = StartTime.Year
+		MonthValue = StartTime.Month
+		DayValue = StartTime.Day
+		HourValue = StartTime.Hour
+		MinuteValue = StartTime.Minute
+		SecondValue = StartTime.Second
+		PrintLine(blah, YearValue & "," & MonthValue & "," & DayValue & "," & HourValue & "," & MinuteValue & "," & SecondValue)
+
+		YearValue = ChangedDate.Year
+		MonthValue = ChangedDate.Month
+		DayValue = ChangedDate.Day
+		HourValue = ChangedDate.Hour
+		MinuteValue = ChangedDate.Minute
+		SecondValue = ChangedDate.Second
+		PrintLine(blah, YearValue & "," & MonthValue & "," & DayValue & "," & HourValue & "," & MinuteValue & "," & SecondValue)
+
+		PrintLine(blah, DisplayColumns)
+		PrintLine(blah, WeekStart)
+		PrintLine(blah, ShowConfirm)
+		PrintLine(blah, RowsPerPage)
+		PrintLine(blah, MaxEntries)
+		PrintLine(blah, SortOrder)
+		PrintLine(blah, FileVersion)
+		PrintLine(blah, ViewMode)
+		PrintLine(blah, DayMarker)
+		PrintLine(blah, AutoSave)
+		PrintLine(blah, RetentionDays)
+		PrintLine(blah, CNSEnd)
+		' The check reads only this count; the trailing 0 is never read.
+		PrintLine(blah, LineCount)
+		PrintLine(blah, 0)
+
+		FileClose(blah)
+
+		OnFileWritten()
+	End Sub
+
+	''' <summary>
+	''' Repeats until both checks pass, rewriting defaults after each failure. A fresh file
+	''' stores a count of 0, fails once, and the rewrite stores the measured count. A header
+	''' mismatch needs two rewrites.
+	''' </summary>
+	Private Sub CNSFileOpen()
+		Dim CNSreadwork As Integer
+		Dim xm As Integer
+		Dim CNReadstr As String
+		Dim w As Integer
+
+		Do
+			xm = FreeFile()
+			FileOpen(xm, DataFileName, OpenMode.Input)
+			Input(xm, CNReadstr)
+			If CNReadstr <> CNSHead Then
+				CheckResult = 1
+			Else
+				'****************
+				'前設定行数検出
+				'****************
+				w = 0
+				' Counts each item Input returns after the header, end marker included; Input
+				' splits on commas, so a date line adds six.
+				While CNReadstr <> CNSEnd
+					Input(xm, CNReadstr)
+					w += 1
+				End While
+				Input(xm, CNReadstr)
+				CNSreadwork = CInt(Val(CNReadstr))
+				' A stored count outside 0 to 199 fails before any comparison.
+				If CNSreadwork < 0 Or CNSreadwork >= 200 Then
+					CheckResult = 2
+				Else
+					If CNSreadwork <> w Then
+						CheckResult = 2
+					Else
+						CheckResult = 0
+					End If
+				End If
+			End If
+			FileClose(xm)
+			If CheckResult = 0 Then
+				LineCount = w
+				Exit Sub
+			End If
+			NeedsRebuild = True
+			LineCount = w
+			WriteDefaultFile()
+		Loop
+	End Sub
+
+	''' <summary>
+	''' Same codes that CNSFileOpen keeps in CheckResult.
+	''' </summary>
+	Public Enum LoadStatus
+		Ok = 0
+		HeaderMismatch = 1
+		CountMismatch = 2
+	End Enum
+
+End Class
