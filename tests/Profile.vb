@@ -1,0 +1,47 @@
+''' <summary>
+''' A throwaway user profile for one test: ApplicationData and Desktop point into a temporary
+''' folder, and the suite's programs run as child processes under it.
+''' </summary>
+Public Class Profile
+    Implements IDisposable
+
+    Public ReadOnly Home As String = Path.Combine(Path.GetTempPath(), "profile-" & Guid.NewGuid().ToString("N"))
+    Public ReadOnly Property DataFolder As String
+        Get
+            Return Path.Combine(Home, ".config", "Galrero", "DragDrop")
+        End Get
+    End Property
+    Public ReadOnly Property Desktop As String
+        Get
+            Return Path.Combine(Home, "Desktop")
+        End Get
+    End Property
+
+    Public Sub New()
+        Directory.CreateDirectory(Desktop)
+    End Sub
+
+    ''' <summary>Runs a built program of the suite (beside the tests) and returns its exit code.</summary>
+    Public Function Run(program As String, timeoutMs As Integer, ParamArray args As String()) As Integer
+        Dim start As New Diagnostics.ProcessStartInfo("mono")
+        start.Arguments = """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, program) & """"
+        For Each arg In args
+            start.Arguments &= " """ & arg & """"
+        Next
+        start.UseShellExecute = False
+        start.EnvironmentVariables("HOME") = Home
+        start.EnvironmentVariables("XDG_CONFIG_HOME") = Path.Combine(Home, ".config")
+        start.EnvironmentVariables("MONO_IOMAP") = "all"
+        Using child = Diagnostics.Process.Start(start)
+            If Not child.WaitForExit(timeoutMs) Then
+                child.Kill()
+                Throw New TimeoutException(program & " did not end")
+            End If
+            Return child.ExitCode
+        End Using
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Home, True)
+    End Sub
+End Class

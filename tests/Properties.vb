@@ -1,0 +1,2 @@
+' Forms share one message loop under Mono: the tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
