@@ -17,6 +17,18 @@ Public Class Profile
         End Get
     End Property
 
+    Private Shared ThisProcess As Profile
+
+    ''' <summary>Points this test process's own ApplicationData and Desktop at one throwaway profile.</summary>
+    Public Shared Function UseForThisProcess() As Profile
+        If ThisProcess Is Nothing Then
+            ThisProcess = New Profile
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(ThisProcess.Home, ".config"))
+            Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", ThisProcess.Desktop)
+        End If
+        Return ThisProcess
+    End Function
+
     Public Sub New()
         Directory.CreateDirectory(Desktop)
     End Sub
@@ -31,6 +43,7 @@ Public Class Profile
         start.UseShellExecute = False
         start.EnvironmentVariables("HOME") = Home
         start.EnvironmentVariables("XDG_CONFIG_HOME") = Path.Combine(Home, ".config")
+        start.EnvironmentVariables("XDG_DESKTOP_DIR") = Desktop
         start.EnvironmentVariables("MONO_IOMAP") = "all"
         Using child = Diagnostics.Process.Start(start)
             If Not child.WaitForExit(timeoutMs) Then
