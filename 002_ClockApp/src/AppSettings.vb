@@ -71,7 +71,7 @@ Friend Module AppSettings
     ''' <summary>
     ''' Copied from the form's timer at module start; later interval changes are not seen here.
     ''' </summary>
-    Public PollInterval As Integer = MyServices.Project.Forms.ClockForm.ClockTimer.Interval
+    Public PollInterval As Integer = My.Forms.ClockForm.ClockTimer.Interval
     Public StatusText As String
     Public IsDirty As Boolean = False
     Public LastSavedPath As String = ""

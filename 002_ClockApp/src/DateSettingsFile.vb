@@ -145,6 +145,19 @@ Partial Public Class DateSettingsFile
 	End Sub
 
 	''' <summary>
+	''' Called once the defaults are written and the file is closed; nothing more is needed there.
+	''' </summary>
+	Private Sub OnFileWritten()
+	End Sub
+
+	''' <summary>
+	''' Closes every file that FileOpen still holds, so the settings file is free after Initialize.
+	''' </summary>
+	Private Sub ReleaseAll()
+		FileClose()
+	End Sub
+
+	''' <summary>
 	''' Same codes that CNSFileOpen keeps in CheckResult.
 	''' </summary>
 	Public Enum LoadStatus

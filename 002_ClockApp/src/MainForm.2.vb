@@ -232,6 +232,10 @@ Partial Public Class MainForm
         InsertCurrentEntry()
     End Sub
 
+    Private Sub LoadFileTimes()
+        AppSettings.LastCheckTime = System.IO.File.GetLastWriteTime(_droppedPath)
+    End Sub
+
     Private Sub HandleDragEnter(ByVal sender As Object, ByVal e As DragEventArgs) Handles PathTextBox.DragEnter
         e.Effect = DragDropEffects.Copy
     End Sub
@@ -252,7 +256,20 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub HandleReservedB(ByVal sender As Object, ByVal e As EventArgs) Handles DropPictureBox.Click
-
+        Using clock As New ClockForm
+            clock.Hour = Hour12
+            clock.Minute = Minute
+            clock.Second = Second
+            clock.IsAfternoon = IsPm
+            clock.ScaleX = ScaleX
+            clock.ScaleY = ScaleY
+            clock.ShowDialog(Me)
+            Hour12 = clock.Hour
+            Minute = clock.Minute
+            Second = clock.Second
+            IsPm = clock.IsAfternoon
+        End Using
+        DropPictureBox.Refresh()
     End Sub
 
     Private Sub HandleTabSelected(ByVal sender As Object, ByVal e As EventArgs) Handles ModeTabs.SelectedIndexChanged
@@ -372,7 +389,7 @@ Partial Public Class MainForm
 
         _caretPosition = caretIndex
         Me.PathTextBox.Refresh()
-
+        SaveToFile()
     End Sub
 
     Private Function ParseEntry(ByVal entry As String) As DateTime
@@ -598,6 +615,7 @@ Partial Public Class MainForm
         If MsgBox("初期時刻一覧にしますか", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             LoadSampleEntries()
         End If
+        SaveToFile()
     End Sub
 
 
@@ -746,6 +764,29 @@ Partial Public Class MainForm
         Dim pickedDate As New DateTime(_selectedYear, _selectedMonth, _selectedDay)
         Me.DatePicker1.Value = pickedDate
         RefreshDateLabels()
+    End Sub
+
+    Private Sub MainForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        Dim settingsFile As New DateSettingsFile
+        settingsFile.Initialize()
+        LoadFromFile()
+        HandleFormLoad(sender, e)
+        AdjustLayout()
+    End Sub
+
+    ''' <summary>
+    ''' Lays out the clock as ClockForm_Load and ClockForm_ResizeEnd do: a square box scaled
+    ''' against 176 pixels, with its bands at 40%, 60% and 80% of the face radius.
+    ''' </summary>
+    Private Sub AdjustLayout()
+        Dim side As Integer = Math.Min(Me.NowButton.Left - 12, Me.TimeTab.ClientSize.Height - 8)
+        Me.DropPictureBox.Size = New Size(side, side)
+        ScaleX = side / 176
+        ScaleY = 1
+        InnerRingRadius = side / 2 * 0.4
+        MiddleRingRadius = side / 2 * 0.6
+        OuterRingRadius = side / 2 * 0.8
+        Me.DropPictureBox.Refresh()
     End Sub
 
     Private Sub HandleFormLoad(ByVal sender As Object, ByVal e As EventArgs) Handles TodayButton.Click
