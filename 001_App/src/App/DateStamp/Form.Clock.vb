@@ -115,6 +115,7 @@ Public Class ClockForm
         Else
             表示 = 0
             _isPm = Not _isPm
+            扇形係数設定()
         End If
 
         ' Each new drag starts with no pending carry and no quarter directions.
@@ -638,6 +639,7 @@ Public Class ClockForm
         _minuteHand = now_f.Minute
         _secondHand = now_f.Second
         ClockBox.Refresh()
+        扇形係数設定()
     End Sub
 
     Private Sub 現在時刻に設定ToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles SetNowItem.Click
@@ -682,6 +684,16 @@ Public Class ClockForm
     Private Sub DateTimePicker1_ValueChanged(sender As System.Object, e As System.EventArgs) Handles DatePicker.ValueChanged
         MenuTime = 0
         扇形係数設定()
+    End Sub
+
+    ''' <summary>
+    ''' Puts the picked date and the hands into _startDate, which the caller reads when the dialog
+    ''' closes. An hour hand of 12 (noon from the caller) stays 12.
+    ''' </summary>
+    Private Sub 扇形係数設定()
+        Dim h As Integer = _hourHand
+        If _isPm And h < 12 Then h = h + 12
+        _startDate = New DateTime(DatePicker.Value.Year, DatePicker.Value.Month, DatePicker.Value.Day, h, _minuteHand, _secondHand)
     End Sub
 
     Private showN As Integer

@@ -23,7 +23,7 @@ Partial Class MainForm
         Me.components = New System.ComponentModel.Container()
         Me.LoadFolderButton = New System.Windows.Forms.Button()
         Me.FolderDialog = New System.Windows.Forms.FolderBrowserDialog()
-        Me.Worker = New System.ComponentModel.BackgroundWorker()
+        Me.BackgroundWorker1 = New System.ComponentModel.BackgroundWorker()
         Me.DateTextBox = New System.Windows.Forms.TextBox()
         Me.RefreshTimer = New System.Windows.Forms.Timer(Me.components)
         Me.NameTextBox = New System.Windows.Forms.TextBox()
@@ -592,7 +592,7 @@ Partial Class MainForm
 
     Friend WithEvents LoadFolderButton As System.Windows.Forms.Button
     Friend WithEvents FolderDialog As System.Windows.Forms.FolderBrowserDialog
-    Friend WithEvents Worker As System.ComponentModel.BackgroundWorker
+    Friend WithEvents BackgroundWorker1 As System.ComponentModel.BackgroundWorker
     Friend WithEvents DateTextBox As System.Windows.Forms.TextBox
     Friend WithEvents RefreshTimer As System.Windows.Forms.Timer
     Friend WithEvents NameTextBox As System.Windows.Forms.TextBox

@@ -84,7 +84,7 @@ Public Class MainForm
         Me.TopMost = False
         ' Lets the status panel paint before the worker starts.
         Application.DoEvents()
-        Worker.RunWorkerAsync()
+        BackgroundWorker1.RunWorkerAsync()
         RefreshTimer.Interval = 100
 
     End Sub
@@ -272,27 +272,27 @@ Public Class MainForm
     ''' fixed order: folder load, restore-file load, apply (folders before files), then restore. All
     ''' flags are cleared afterwards.
     ''' </summary>
-    Private Sub BackgroundWorker1_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles Worker.DoWork
+    Private Sub BackgroundWorker1_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         If isClosing Then _worker.BeginExit()
 
         If _isRefreshing Then
-            _worker.LoadFolder(FolderPath)
+            _worker.Run(FolderPath)
             markerStart = 0
             ' After each load the marker spans every row, from 0 to the last _taskSlots index.
             markerEnd = _taskSlots.Length - 1
         End If
         If _hasChanges Then
-            _worker.LoadRestoreFile(FolderPath)
+            _worker.RestoreFromLog(FolderPath)
             markerStart = 0
             markerEnd = _taskSlots.Length - 1
         End If
         If _isExporting Then
-            _worker.ApplyFolderDates()
-            _worker.ApplyFileDates()
+            _worker.ApplyFolderTimes()
+            _worker.ApplyFileTimes()
             ' SaveRestoreFile is skipped while closing, so the exit path only applies dates.
             If isClosing = False Then _worker.SaveRestoreFile()
         End If
-        If _isImporting Then _worker.RestoreAllDates()
+        If _isImporting Then _worker.SyncStoredTimes()
         _isRefreshing = False
         _hasChanges = False
         _isExporting = False
@@ -358,13 +358,14 @@ Public Class MainForm
                     End
                 End If
 
-                If _worker.ErrorText <> "" Then
+                If _worker.DateErrorText <> "" Then
                     ' The timer is stopped while the modal error dialog is open, so the tick does
                     ' not run again underneath it.
                     RefreshTimer.Enabled = False
                     Dim dlg As New MessageDialog
-                    dlg.LabelG.Text = _worker.ErrorText
+                    dlg.LabelG.Text = _worker.DateErrorText
                     dlg.ShowDialog()
+                    _worker.DateErrorText = ""
                     RefreshTimer.Enabled = True
                 End If
                 topRow = 0
@@ -1094,7 +1095,7 @@ Public Class MainForm
                 FileList.Visible = False
                 _isExporting = True
                 isBusy = True
-                Worker.RunWorkerAsync()
+                BackgroundWorker1.RunWorkerAsync()
                 RefreshTimer.Interval = 100
 
                 Exit Sub
@@ -1517,7 +1518,7 @@ Public Class MainForm
         isBusy = True
         TopMost = False
         Application.DoEvents()
-        Worker.RunWorkerAsync()
+        BackgroundWorker1.RunWorkerAsync()
         RefreshTimer.Interval = 100
 
     End Sub
@@ -1532,7 +1533,7 @@ Public Class MainForm
         isBusy = True
         Me.TopMost = False
         Application.DoEvents()
-        Worker.RunWorkerAsync()
+        BackgroundWorker1.RunWorkerAsync()
         RefreshTimer.Interval = 100
     End Sub
     ''' <summary>
@@ -1690,8 +1691,8 @@ sinpai:
     End Sub
 
     ''' <summary>
-    ''' The record is reset from ._accessedAt before RevertFolderDate receives its index; file rows
-    ''' use ._accessedDate and RevertFileDate in the same way.
+    ''' The record is reset from ._accessedAt before SetFolderTime receives its index; file rows
+    ''' use ._accessedDate and SetFileTime in the same way.
     ''' </summary>
     Private Sub 作成日時を元に戻すToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UndoCreatedMenuItem.Click
 
@@ -1702,7 +1703,7 @@ sinpai:
                 With _fileRecords(en3)
                     ._createdAt = ._accessedAt
 
-                    _worker.RevertFolderDate(en3)
+                    _worker.SetFolderTime(en3)
                     ._isSelected = False
                     ._reserved = _worker.FormatDate(._createdAt)
                 End With
@@ -1712,7 +1713,7 @@ sinpai:
                 With _itemRecords(en3)
                     ._createdDate = ._accessedDate
 
-                    _worker.RevertFileDate(en3)
+                    _worker.SetFileTime(en3)
                     ._isMarked = False
                     ._spare = _worker.FormatDate(._createdDate)
 
@@ -1735,7 +1736,7 @@ sinpai:
                 en3 = ._endIndex
                 With _fileRecords(en3)
                     ._modifiedAt = ._originalModifiedAt
-                    _worker.RevertFolderDate(en3)
+                    _worker.SetFolderTime(en3)
                     ._isReadOnly = False
                     ._comment = _worker.FormatDate(._modifiedAt)
                 End With
@@ -1744,7 +1745,7 @@ sinpai:
                 en3 = ._startIndex
                 With _itemRecords(en3)
                     ._modifiedDate = ._originalDate
-                    _worker.RevertFileDate(en3)
+                    _worker.SetFileTime(en3)
                     ._isHidden = False
                     ._note = _worker.FormatDate(._modifiedDate)
                 End With
@@ -1792,11 +1793,11 @@ sinpai:
 
         Me.TopMost = False
 
-        ' Makes DoWork call LoadRestoreFile with the path held in FolderPath.
+        ' Makes DoWork call RestoreFromLog with the path held in FolderPath.
         _hasChanges = True
 
         Application.DoEvents()
-        Worker.RunWorkerAsync()
+        BackgroundWorker1.RunWorkerAsync()
         RefreshTimer.Interval = 100
     End Sub
 
@@ -1982,14 +1983,14 @@ sinpai:
             If bflg Then
                 With _fileRecords(en3)
                     ._createdAt = ._accessedAt
-                    _worker.RevertFolderDate(en3)
+                    _worker.SetFolderTime(en3)
                     ._isSelected = False
                     ._reserved = _worker.FormatDate(._createdAt)
                 End With
             Else
                 With _itemRecords(en5)
                     ._createdDate = ._accessedDate
-                    _worker.RevertFileDate(en5)
+                    _worker.SetFileTime(en5)
                     ._isMarked = False
                     ._spare = _worker.FormatDate(._createdDate)
                 End With
@@ -2014,7 +2015,7 @@ sinpai:
                 With _fileRecords(en3)
                     ._modifiedAt = ._originalModifiedAt
 
-                    _worker.RevertFolderDate(en3)
+                    _worker.SetFolderTime(en3)
                     ._isReadOnly = False
                     ._comment = _worker.FormatDate(._modifiedAt)
                 End With
@@ -2022,7 +2023,7 @@ sinpai:
             Else
                 With _itemRecords(en5)
                     ._modifiedDate = ._originalDate
-                    _worker.RevertFileDate(en5)
+                    _worker.SetFileTime(en5)
                     ._isHidden = False
                     ._note = _worker.FormatDate(._modifiedDate)
                 End With

@@ -290,6 +290,12 @@ NE1:
             Loop While nf_jj
         End Sub
 
+        ' 終了処理の開始
+        Public Sub BeginExit()
+            ' From here a paused search ends the process in a_stop instead of waiting.
+            nf_end1 = True
+        End Sub
+
         ' 速度調整と強制終了の確認
         Private Sub spped_do()
             ' Sleeps _progressMax milliseconds per item when positive, and Run sets it to 0. A
@@ -313,10 +319,9 @@ NE1:
             Dim n2 As Integer
             Dim path2 As String
 
-            ' For each position, the scan remembers the latest later path that sorts below the
-            ' current one, compared case-insensitively. The first later path that does not, once
-            ' one was found, triggers one swap and ends the scan by setting n2 to the bound. The
-            ' root is a prefix of every other path, so it stays at index 1.
+            ' Selection sort on the paths, compared case-insensitively: each position takes the
+            ' smallest later path, so every folder comes right before its subfolders. The root is a
+            ' prefix of every other path, so it stays at index 1.
             For n1 = 1 To nf_fd_count - 1
                 path1 = AppState._fileRecords(n1)._fileName
                 n_min = 0
@@ -324,13 +329,14 @@ NE1:
                     path2 = AppState._fileRecords(n2)._fileName
                     If path1.ToLower() > path2.ToLower() Then
                         n_min = n2
-                    ElseIf n_min > 0 Then
-                        sort_work = AppState._fileRecords(n1)
-                        AppState._fileRecords(n1) = AppState._fileRecords(n_min)
-                        AppState._fileRecords(n_min) = sort_work
-                        n2 = nf_fd_count
+                        path1 = path2
                     End If
                 Next
+                If n_min > 0 Then
+                    sort_work = AppState._fileRecords(n1)
+                    AppState._fileRecords(n1) = AppState._fileRecords(n_min)
+                    AppState._fileRecords(n_min) = sort_work
+                End If
 
                 If n1 Mod 17 = 0 Then
                     AppState._standbyStatus = "Foldaソート中"
@@ -802,6 +808,16 @@ NE2:
 
         End Sub
 
+        ' 日付書換後の確認と、次の日付情報ファイル
+        Public Sub SaveRestoreFile()
+            ' After an apply, as at the end of RestoreFromLog: the failures are collected, a fresh
+            ' log of the times now on disk is written, and the next restore-file name is picked
+            ' beside the root folder.
+            CollectMismatches()
+            file_()
+            file_open_save(AppState._fileRecords(1)._fileName)
+        End Sub
+
         ' ファイル オープン、クローズ
         Private Sub file_()
 
@@ -810,6 +826,7 @@ NE2:
             If File.Exists(AppState._originalTimesPath) Then
                 File.Delete(AppState._originalTimesPath)
             End If
+            Directory.CreateDirectory(AppState._dataFolder)
             ' The log is UTF-16 (Encoding.Unicode), and every reader opens it with the same
             ' encoding. Each entry is five lines: File or Directory, the full path, then creation,
             ' last-write and last-access time. The log ends with a line END.
@@ -1705,6 +1722,18 @@ line_end:
 
             path_shortcut_icon = path_work_icon
 
+        End Sub
+
+        ' ディスクから読んだ日付の調整
+        Private Sub date_sa_shori(ByRef d As Date)
+            ' The adjustments hiduke_sansya makes to logged dates, applied to a date read from
+            ' disk; its fractions of a second stay.
+            If d.Year > 3000 Then
+                d = DateAdd(DateInterval.Year, AppState._retryCount, d)
+            End If
+            If AppState._isPaused And d.Second Mod 2 = 1 Then
+                d = DateAdd(DateInterval.Second, -1, d)
+            End If
         End Sub
 
         Private Function hiduke_sansya(ByVal dd As String) As Date
