@@ -1538,7 +1538,7 @@ line_end:
                 If Len(n4) > Len(nf_hukugen_folder_root) Then
                     If Mid(n4, 1, Len(nf_hukugen_folder_root)) = nf_hukugen_folder_root Then
                         n09 = Mid(n4, Len(nf_hukugen_folder_root) + 2, (Len(n4) - Len(nf_hukugen_folder_root)))
-                        n09 = nf_hukugen_folder_add & "\" & n09
+                        n09 = nf_hukugen_folder_add & Path.DirectorySeparatorChar & n09
                         If System.IO.Directory.Exists(n09) Then
                             file_ue_name = n09
                         ElseIf System.IO.File.Exists(n09) Then
