@@ -11,7 +11,7 @@ Public Class DateResetTests
                 File.WriteAllText(Path.Combine(p.Desktop, name), "x")
             Next
 
-            Assert.Equal(0, p.Run("DateReset.exe", 30000))
+            Assert.Equal(0, p.Run("DateReset.exe", 30000, 0))
 
             Assert.Equal({"keep.txt"}, Directory.GetFiles(p.DataFolder).Select(AddressOf Path.GetFileName))
             Assert.Equal({"keep.lnk"}, Directory.GetFiles(p.Desktop).Select(AddressOf Path.GetFileName))
@@ -21,7 +21,7 @@ Public Class DateResetTests
     <Fact>
     Public Sub LeavesNoDataFolderWhereThereWasNone()
         Using p As New Profile
-            Assert.Equal(0, p.Run("DateReset.exe", 30000))
+            Assert.Equal(0, p.Run("DateReset.exe", 30000, 0))
 
             Assert.False(Directory.Exists(Path.GetDirectoryName(p.DataFolder)))
         End Using

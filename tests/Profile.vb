@@ -33,8 +33,12 @@ Public Class Profile
         Directory.CreateDirectory(Desktop)
     End Sub
 
-    ''' <summary>Runs a built program of the suite (beside the tests) and returns its exit code.</summary>
-    Public Function Run(program As String, timeoutMs As Integer, ParamArray args As String()) As Integer
+    ''' <summary>
+    ''' Runs a built program of the suite (beside the tests) and returns its exit code. When
+    ''' answerAfterMs is above 0, Return is typed into the focused window after that time, as a user
+    ''' closes a message box.
+    ''' </summary>
+    Public Function Run(program As String, timeoutMs As Integer, answerAfterMs As Integer, ParamArray args As String()) As Integer
         Dim start As New Diagnostics.ProcessStartInfo("mono")
         start.Arguments = """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, program) & """"
         For Each arg In args
@@ -46,6 +50,9 @@ Public Class Profile
         start.EnvironmentVariables("XDG_DESKTOP_DIR") = Desktop
         start.EnvironmentVariables("MONO_IOMAP") = "all"
         Using child = Diagnostics.Process.Start(start)
+            If answerAfterMs > 0 AndAlso Not child.WaitForExit(answerAfterMs) Then
+                Diagnostics.Process.Start("xdotool", "key Return").WaitForExit()
+            End If
             If Not child.WaitForExit(timeoutMs) Then
                 child.Kill()
                 Throw New TimeoutException(program & " did not end")

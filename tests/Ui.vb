@@ -17,20 +17,24 @@ Public Module Ui
         found.Invoke(target, {args})
     End Sub
 
-    ''' <summary>Runs action; each modal dialog it opens is handed to answer. Returns their count.</summary>
+    ''' <summary>
+    ''' Runs action; each modal dialog it opens is handed to answer one tick after it is first
+    ''' seen, once its Load has finished. Returns their count.
+    ''' </summary>
     Public Function Answering(answer As Action(Of Form), action As Action) As Integer
         Dim seen As New HashSet(Of Form)
+        Dim answered As New HashSet(Of Form)
         Using timer As New Timer With {.Interval = 50}
             AddHandler timer.Tick,
                 Sub()
                     For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
-                        If seen.Add(dialog) Then answer(dialog)
+                        If Not seen.Add(dialog) AndAlso answered.Add(dialog) Then answer(dialog)
                     Next
                 End Sub
             timer.Start()
             action()
         End Using
-        Return seen.Count
+        Return answered.Count
     End Function
 
     ''' <summary>Clicks the message box button that reads text (Mono shows them in English).</summary>

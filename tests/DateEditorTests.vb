@@ -1,0 +1,302 @@
+Imports System.Windows.Forms
+Imports App.DateStamp
+
+''' <summary>
+''' Drives the date editor as a user does, on a tree made in the test profile:
+''' tree\a.txt, tree\b\c.txt, which list as rows 0 (tree), 1 (a.txt), 2 (b) and 3 (c.txt).
+''' </summary>
+Public Class DateEditorTests
+    Implements IDisposable
+
+    Private ReadOnly Tree As String
+    Private ReadOnly FileA As String
+    Private ReadOnly FileC As String
+    Private ReadOnly Form As MainForm
+    Private Shared ReadOnly Old As Date = #7/7/2021 10:00:06 AM#
+
+    Public Sub New()
+        Tree = Path.Combine(Profile.UseForThisProcess().Home, Guid.NewGuid().ToString("N"), "tree")
+        FileA = Path.Combine(Tree, "a.txt")
+        FileC = Path.Combine(Tree, "b", "c.txt")
+        Directory.CreateDirectory(Path.GetDirectoryName(FileC))
+        For Each f In {FileA, FileC}
+            File.WriteAllText(f, "x")
+            File.SetLastWriteTime(f, Old)
+        Next
+        Form = NewForm()
+    End Sub
+
+    ' Mono runs AppState's initializers when it compiles a method that uses the module, so the
+    ' form is made here, after the profile is in place.
+    <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.NoInlining)>
+    Private Shared Function NewForm() As MainForm
+        Dim made As New MainForm
+        made.Show()
+        Return made
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Answering(Sub(d) d.Close(), Sub() Form.Dispose())
+    End Sub
+
+    Private Sub WaitForWorker()
+        Dim until = Now.AddSeconds(30)
+        Do
+            Application.DoEvents()
+        Loop Until Form.FileList.Visible AndAlso Form.ButtonPanel.Enabled OrElse Now > until
+        Assert.True(Form.ButtonPanel.Enabled, "the worker did not finish")
+    End Sub
+
+    Private Sub LoadFolder(folder As String)
+        Form.FolderDialog.SelectedPath = folder
+        Answering(Sub(d) Press(d, "OK"), Sub() Form.LoadFolderButton.PerformClick())
+        WaitForWorker()
+    End Sub
+
+    Private Sub LoadRestoreFile(restoreFile As String)
+        Form.OpenDialog.FileName = restoreFile
+        Answering(Sub(d) Press(d, "Open"), Sub() Form.LoadRestoreInfoButton.PerformClick())
+        WaitForWorker()
+    End Sub
+
+    Private Sub SetDates()
+        Answering(Sub(d) Press(d, "OK"), Sub()
+                                             Form.SetDateButton.PerformClick()
+                                             WaitForWorker()
+                                         End Sub)
+    End Sub
+
+    Private ReadOnly Property RowHeight As Integer
+        Get
+            Return CInt(Form.FileList.Height / 22)
+        End Get
+    End Property
+
+    ''' <summary>Presses and releases the mouse on a visible row, in the name (0), created (1) or modified (2) column.</summary>
+    Private Sub ClickRow(line As Integer, column As Integer)
+        Dim x = If(column = 0, RowHeight * 2, RowHeight * (2 + column * 12) + 4)
+        Dim y = (line + 1) * RowHeight + RowHeight \ 2
+        Raise(Form.FileList, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+        Raise(Form.FileList, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+        Raise(Form.FileList, "OnClick", EventArgs.Empty)
+    End Sub
+
+    Private Shared Function FileRow(fullPath As String) As AppState.ListItem
+        Return AppState._itemRecords.First(Function(r) r._title IsNot Nothing AndAlso Path.GetFullPath(r._title) = fullPath)
+    End Function
+
+    Private Sub OpenMenu()
+        Raise(Form.FileContextMenu, "OnOpening", New System.ComponentModel.CancelEventArgs)
+    End Sub
+
+    <Fact>
+    Public Sub LoadListsTheTreeAndLogsItsTimes()
+        LoadFolder(Tree)
+
+        Assert.Equal(4, AppState._taskSlots.Length)
+        Assert.Equal({True, False, True, False}, AppState._taskSlots.Select(Function(s) s._isDone))
+        Assert.Equal(_worker.FormatDate(Old), FileRow(FileA)._note)
+        Assert.Contains(FileC, File.ReadAllText(AppState._originalTimesPath, Text.Encoding.Unicode))
+        Assert.Equal(Path.Combine(Path.GetDirectoryName(Tree), "日時情報_tree.dat"), Path.GetFullPath(AppState._pendingFile))
+    End Sub
+
+    <Fact>
+    Public Sub EditorChangesADateAndIgnoresAnImpossibleOne()
+        LoadFolder(Tree)
+        ClickRow(1, 2)
+        ClickRow(1, 2)
+        Assert.True(Form.DateEditPanel.Visible)
+
+        Form.YearUpDown.Value = 2020
+        Form.DayComboBox.SelectedIndex = 30
+        Assert.Equal(#7/31/2020 10:00:06 AM#, FileRow(FileA)._modifiedDate)
+        Assert.True(FileRow(FileA)._isHidden)
+        Form.MonthComboBox.SelectedIndex = 1
+        Assert.Equal(#7/31/2020 10:00:06 AM#, FileRow(FileA)._modifiedDate)
+    End Sub
+
+    <Fact>
+    Public Sub ClockDialogSetsTheRowsDate()
+        LoadFolder(Tree)
+        ClickRow(1, 1)
+        ClickRow(1, 1)
+        Dim shown = Answering(Sub(d)
+                                  Dim clock = DirectCast(d, ClockForm)
+                                  Dim center = clock.ClockBox.Width \ 2
+                                  Raise(clock.ClockBox, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, center, center, 0))
+                                  Dim r = CInt(center * 0.7)
+                                  Raise(clock.ClockBox, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, center + r, center, 0))
+                                  Raise(clock.ClockBox, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 1, center, center + r, 0))
+                                  Raise(clock.TodayLabel, "OnClick", EventArgs.Empty)
+                                  clock.Close()
+                              End Sub, Sub() Raise(Form.ClockIcon, "OnClick", EventArgs.Empty))
+
+        Assert.Equal(1, shown)
+        Dim created = FileRow(FileA)._createdDate
+        Assert.Equal(Today, created.Date)
+        Assert.Equal(30, created.Minute)
+        Assert.True(created.Hour >= 12)
+        Assert.True(FileRow(FileA)._isMarked)
+
+        ClickRow(3, 2)
+        OpenMenu()
+        Answering(Sub(d)
+                      DirectCast(d, ClockForm).PlusFiveItem.PerformClick()
+                      d.Close()
+                  End Sub, Sub() Form.ModifiedClockMenuItem.PerformClick())
+        Assert.Equal(Now.AddMinutes(5).Minute, FileRow(FileC)._modifiedDate.Minute)
+    End Sub
+
+    <Fact>
+    Public Sub CopyPasteMarkersAndUndo()
+        LoadFolder(Tree)
+        Answering(Sub(d)
+                      DirectCast(d, ClockForm).DatePicker.Value = #1/2/2020#
+                      d.Close()
+                  End Sub, Sub() Form.CopyCurrentModifiedMenuItem.PerformClick())
+        ClickRow(3, 0)
+        Form.PasteModifiedMenuItem.PerformClick()
+        Assert.Equal(#1/2/2020#, FileRow(FileC)._modifiedDate.Date)
+
+        ClickRow(1, 0)
+        Form.CopyModifiedMenuItem.PerformClick()
+        Form.SetMarkerFromFolderMenuItem.PerformClick()
+        Form.PasteModifiedRangeMenuItem.PerformClick()
+        Assert.True(FileRow(FileA)._isHidden)
+        Assert.True(AppState._fileRecords(1)._isReadOnly)
+        Assert.Equal(#1/2/2020#, FileRow(FileC)._modifiedDate.Date)
+
+        ClickRow(3, 0)
+        OpenMenu()
+        Assert.True(Form.UndoModifiedMenuItem.Enabled)
+        Form.UndoModifiedMenuItem.PerformClick()
+        Assert.Equal(Old, FileRow(FileC)._modifiedDate)
+        Assert.False(FileRow(FileC)._isHidden)
+
+        Form.MarkAllMenuItem.PerformClick()
+        Form.UndoModifiedRangeMenuItem.PerformClick()
+        Assert.False(AppState._fileRecords(1)._isReadOnly)
+        Assert.False(FileRow(FileA)._isHidden)
+    End Sub
+
+    <Fact>
+    Public Sub SetWritesTheDatesKeepsTheRestoreFileAndPutsThemBack()
+        LoadFolder(Tree)
+        Dim restoreFile = Path.GetFullPath(AppState._pendingFile)
+        ClickRow(1, 0)
+        Answering(Sub(d)
+                      DirectCast(d, ClockForm).DatePicker.Value = #1/2/2020#
+                      d.Close()
+                  End Sub, Sub() Form.CopyCurrentModifiedMenuItem.PerformClick())
+        Form.PasteModifiedMenuItem.PerformClick()
+        Dim target = FileRow(FileA)._modifiedDate
+
+        SetDates()
+
+        Assert.Equal(target, File.GetLastWriteTime(FileA))
+        Assert.Contains("2021/07/07 10:00:06", File.ReadAllText(restoreFile, Text.Encoding.Unicode))
+        Assert.True(File.Exists(AppState._originalTimesPath))
+
+        Answering(Sub(d) Press(d, "OK"), Sub() Form.RestoreDateButton.PerformClick())
+        WaitForWorker()
+        Assert.Equal(Old, File.GetLastWriteTime(FileA))
+    End Sub
+
+    <Fact>
+    Public Sub RestoreFileBecomesPendingDatesAlsoAfterTheFolderMoved()
+        LoadFolder(Tree)
+        Dim restoreFile = Path.GetFullPath(AppState._pendingFile)
+        SetDates()
+        Dim moved = Path.Combine(Profile.UseForThisProcess().Home, Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(moved)
+        Directory.Move(Tree, Path.Combine(moved, "tree"))
+        File.Move(restoreFile, Path.Combine(moved, "日時情報_tree.dat"))
+        Dim movedA = Path.Combine(moved, "tree", "a.txt")
+        File.SetLastWriteTime(movedA, #1/1/2022#)
+
+        LoadRestoreFile(Path.Combine(moved, "日時情報_tree.dat"))
+
+        Assert.True(FileRow(movedA)._isHidden)
+        Assert.Equal(Old, FileRow(movedA)._modifiedDate)
+        SetDates()
+        Assert.Equal(Old, File.GetLastWriteTime(movedA))
+    End Sub
+
+    <Fact>
+    Public Sub NameFormsSwitchFromTheListAndTheMenu()
+        LoadFolder(Tree)
+        OpenMenu()
+        Assert.True(Form.MiddleNameMenuItem.Checked)
+        ClickRow(0, 0)
+        OpenMenu()
+        Assert.True(Form.ShrinkNameMenuItem.Checked)
+        Form.FrontNameMenuItem.PerformClick()
+        OpenMenu()
+        Assert.True(Form.FrontNameMenuItem.Checked)
+    End Sub
+
+    <Fact>
+    Public Sub ScrollingMovesByRowsAndByFolders()
+        For i = 1 To 6
+            File.WriteAllText(Path.Combine(Tree, "f" & i & ".txt"), "x")
+            File.WriteAllText(Path.Combine(Tree, "b", "g" & i & ".txt"), "x")
+        Next
+        LoadFolder(Tree)
+
+        Form.DownButton.PerformClick()
+        Assert.Equal(8, Form.FileScrollBar.Value)
+        Form.UpButton.PerformClick()
+        Assert.Equal(0, Form.FileScrollBar.Value)
+
+        Dim y = RowHeight * 5
+        Raise(Form.FileList, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 4, y, 0))
+        Raise(Form.FileList, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 1, 4, y - RowHeight * 3, 0))
+        Assert.Equal(3, Form.FileScrollBar.Value)
+    End Sub
+
+    <Fact>
+    Public Sub EvenSecondModeRoundsDatesDown()
+        AppState._isPaused = True
+        Try
+            File.SetLastWriteTime(FileA, Old.AddSeconds(1))
+            LoadFolder(Tree)
+            Assert.Equal(Old, FileRow(FileA)._modifiedDate)
+        Finally
+            AppState._isPaused = False
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FoldersListInPathOrder()
+        For Each name In {"b\z", "A", "c"}
+            Directory.CreateDirectory(Path.Combine(Tree, name))
+        Next
+        LoadFolder(Tree)
+
+        Dim folders = AppState._fileRecords.Skip(1).Select(Function(r) Path.GetFileName(r._fileName))
+        Assert.Equal({"tree", "A", "b", "z", "c"}, folders)
+    End Sub
+
+    <Fact>
+    Public Sub ClosingAsksAndStaysOpenWhenNotConfirmed()
+        LoadFolder(Tree)
+        Assert.Equal(1, Answering(Sub(d) d.Close(), Sub() Form.Close()))
+        Assert.True(Form.Visible)
+    End Sub
+End Class
+
+Public Class FolderRefusalTests
+
+    <Fact>
+    Public Sub ProfileFolderAndOtherUsersFoldersEndTheProgramAfterAMessage()
+        Using p As New Profile
+            Dim otherUser = Path.Combine(p.Home, "Users", "other")
+            Directory.CreateDirectory(otherUser)
+
+            Assert.Equal(0, p.Run("手動日付編集.exe", 30000, 5000, p.Home))
+            Assert.Equal(0, p.Run("手動日付編集.exe", 30000, 5000, otherUser))
+
+            Assert.False(Directory.Exists(p.DataFolder))
+        End Using
+    End Sub
+End Class
