@@ -1726,11 +1726,12 @@ line_end:
 
         ' ディスクから読んだ日付の調整
         Private Sub date_sa_shori(ByRef d As Date)
-            ' The adjustments hiduke_sansya makes to logged dates, applied to a date read from
-            ' disk; its fractions of a second stay.
+            ' Used for dates read from disk and, through hiduke_sansya, from the log; fractions of
+            ' a second stay. Years beyond 3000 are shifted by _retryCount years.
             If d.Year > 3000 Then
                 d = DateAdd(DateInterval.Year, AppState._retryCount, d)
             End If
+            ' With _isPaused set, odd seconds drop by one: 12:00:07 becomes 12:00:06.
             If AppState._isPaused And d.Second Mod 2 = 1 Then
                 d = DateAdd(DateInterval.Second, -1, d)
             End If
@@ -1747,18 +1748,7 @@ line_end:
                 date1 = DateAdd(DateInterval.Year, -AppState._retryCount, date1)
             End If
 
-            ' Years beyond 3000 are shifted by _retryCount years.
-            If date1.Year > 3000 Then
-                date1 = DateAdd(DateInterval.Year, AppState._retryCount, date1)
-            End If
-            ' With _isPaused set, odd seconds drop by one: 12:00:07 becomes 12:00:06.
-            If AppState._isPaused Then
-                Dim a1 As Integer
-                a1 = date1.Second
-                If a1 Mod 2 = 1 Then
-                    date1 = DateAdd(DateInterval.Second, -1, date1)
-                End If
-            End If
+            date_sa_shori(date1)
 
             hiduke_sansya = date1
 
