@@ -167,6 +167,11 @@ Public Class DateEditorTests
         Assert.Equal(#1/2/2020#, FileRow(FileC)._modifiedDate.Date)
 
         ClickRow(3, 0)
+        Form.PasteCreatedMenuItem.PerformClick()
+        OpenMenu()
+        Form.UndoCreatedMenuItem.PerformClick()
+        Assert.Equal(Old, File.GetLastWriteTime(FileC))
+        Assert.True(FileRow(FileC)._isHidden)
         OpenMenu()
         Assert.True(Form.UndoModifiedMenuItem.Enabled)
         Form.UndoModifiedMenuItem.PerformClick()

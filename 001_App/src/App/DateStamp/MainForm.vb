@@ -1703,7 +1703,7 @@ sinpai:
                 With _fileRecords(en3)
                     ._createdAt = ._accessedAt
 
-                    _worker.SetFolderTime(en3)
+                    _worker.SetFolderTime(en3, writeModified:=False)
                     ._isSelected = False
                     ._reserved = _worker.FormatDate(._createdAt)
                 End With
@@ -1713,7 +1713,7 @@ sinpai:
                 With _itemRecords(en3)
                     ._createdDate = ._accessedDate
 
-                    _worker.SetFileTime(en3)
+                    _worker.SetFileTime(en3, writeModified:=False)
                     ._isMarked = False
                     ._spare = _worker.FormatDate(._createdDate)
 
@@ -1736,7 +1736,7 @@ sinpai:
                 en3 = ._endIndex
                 With _fileRecords(en3)
                     ._modifiedAt = ._originalModifiedAt
-                    _worker.SetFolderTime(en3)
+                    _worker.SetFolderTime(en3, writeCreated:=False)
                     ._isReadOnly = False
                     ._comment = _worker.FormatDate(._modifiedAt)
                 End With
@@ -1745,7 +1745,7 @@ sinpai:
                 en3 = ._startIndex
                 With _itemRecords(en3)
                     ._modifiedDate = ._originalDate
-                    _worker.SetFileTime(en3)
+                    _worker.SetFileTime(en3, writeCreated:=False)
                     ._isHidden = False
                     ._note = _worker.FormatDate(._modifiedDate)
                 End With
@@ -1983,14 +1983,14 @@ sinpai:
             If bflg Then
                 With _fileRecords(en3)
                     ._createdAt = ._accessedAt
-                    _worker.SetFolderTime(en3)
+                    _worker.SetFolderTime(en3, writeModified:=False)
                     ._isSelected = False
                     ._reserved = _worker.FormatDate(._createdAt)
                 End With
             Else
                 With _itemRecords(en5)
                     ._createdDate = ._accessedDate
-                    _worker.SetFileTime(en5)
+                    _worker.SetFileTime(en5, writeModified:=False)
                     ._isMarked = False
                     ._spare = _worker.FormatDate(._createdDate)
                 End With
@@ -2015,7 +2015,7 @@ sinpai:
                 With _fileRecords(en3)
                     ._modifiedAt = ._originalModifiedAt
 
-                    _worker.SetFolderTime(en3)
+                    _worker.SetFolderTime(en3, writeCreated:=False)
                     ._isReadOnly = False
                     ._comment = _worker.FormatDate(._modifiedAt)
                 End With
@@ -2023,7 +2023,7 @@ sinpai:
             Else
                 With _itemRecords(en5)
                     ._modifiedDate = ._originalDate
-                    _worker.SetFileTime(en5)
+                    _worker.SetFileTime(en5, writeCreated:=False)
                     ._isHidden = False
                     ._note = _worker.FormatDate(._modifiedDate)
                 End With

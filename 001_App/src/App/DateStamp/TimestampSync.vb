@@ -1029,7 +1029,7 @@ NE2:
             Next
         End Sub
 
-        Public Sub SetFileTime(ByVal n2 As Integer)
+        Public Sub SetFileTime(ByVal n2 As Integer, Optional ByVal writeCreated As Boolean = True, Optional ByVal writeModified As Boolean = True)
             Dim k1 As Integer = 0
             Dim f_path As String
 
@@ -1053,10 +1053,10 @@ NE:
                         ' 読み取り専用解除
                         fi_fileinfo.IsReadOnly = False
 
-                        If ._isMarked Then
+                        If ._isMarked And writeCreated Then
                             fi_fileinfo.CreationTime = ._createdDate
                         End If
-                        If ._isHidden Then
+                        If ._isHidden And writeModified Then
                             fi_fileinfo.LastWriteTime = ._modifiedDate
                         End If
 
@@ -1064,10 +1064,10 @@ NE:
                         fi_fileinfo.IsReadOnly = True
                     Else
 
-                        If ._isMarked Then
+                        If ._isMarked And writeCreated Then
                             fi_fileinfo.CreationTime = ._createdDate
                         End If
-                        If ._isHidden Then
+                        If ._isHidden And writeModified Then
                             fi_fileinfo.LastWriteTime = ._modifiedDate
                         End If
                     End If
@@ -1087,7 +1087,7 @@ NE:
             End With
         End Sub
 
-        Public Sub SetFolderTime(ByVal n2 As Integer)
+        Public Sub SetFolderTime(ByVal n2 As Integer, Optional ByVal writeCreated As Boolean = True, Optional ByVal writeModified As Boolean = True)
             Dim k1 As Integer = 0
             Dim f_path As String
 
@@ -1106,11 +1106,11 @@ NE:
 
                 ' Same six attempts as SetFileTime; folders get no read-only step.
                 Try
-                    If ._isSelected Then
+                    If ._isSelected And writeCreated Then
                         fi_fileinfo.CreationTime = ._createdAt
 
                     End If
-                    If ._isReadOnly Then
+                    If ._isReadOnly And writeModified Then
                         fi_fileinfo.LastWriteTime = ._modifiedAt
                     End If
 
