@@ -85,13 +85,17 @@ Public Class ClockAppTests
     Public Sub ResetAsksAndFillsTheSampleList()
         Form.Show()
         Form.ModeTabs.SelectedTab = Form.SettingsTab
-        Insert(#7/7/2021 10:00:00 AM#)
+        For i = 0 To 10
+            Insert(#7/7/2021 10:00:00 AM#.AddDays(i))
+        Next
 
         Assert.Equal(1, Answering(Sub(d) Press(d, "No"), Sub() Form.ResetButton.PerformClick()))
         Assert.Equal("", Form.PathTextBox.Text)
         Answering(Sub(d) Press(d, "Yes"), Sub() Form.ResetButton.PerformClick())
         Assert.Equal(10, AppSettings.Arguments.Length)
         Assert.Equal(10, File.ReadAllLines(AppSettings.DateListPath).Length - 3)
+        Form.SortButton.PerformClick()
+        Assert.Equal(AppSettings.Arguments.OrderBy(Function(a) a), AppSettings.Arguments)
     End Sub
 
     <Fact>

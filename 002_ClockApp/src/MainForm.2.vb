@@ -609,6 +609,8 @@ Partial Public Class MainForm
         ' the insert and delete paths expect.
         ReDim AppSettings.Arguments(0)
         AppSettings.Arguments(0) = ""
+        ' Index 0 exists in the empty list and in the sample list alike, as SortEntries needs.
+        _currentLine = 0
 
         Me.PathTextBox.Text = ""
 
