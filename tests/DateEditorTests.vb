@@ -148,6 +148,24 @@ Public Class DateEditorTests
     End Sub
 
     <Fact>
+    Public Sub ClockDialogFlipsAmPmWhenTheFirstHourChangeCrossesTwelve()
+        File.SetLastWriteTime(FileA, #7/7/2021 11:00:06 AM#)
+        LoadFolder(Tree)
+        ClickRow(1, 2)
+        ClickRow(1, 2)
+        Answering(Sub(d)
+                      Dim clock = DirectCast(d, ClockForm)
+                      Dim center = clock.ClockBox.Width \ 2
+                      Dim twelve As New MouseEventArgs(MouseButtons.Left, 1, center, center - CInt(center * 0.5), 0)
+                      Raise(clock.ClockBox, "OnMouseDown", twelve)
+                      Raise(clock.ClockBox, "OnMouseMove", twelve)
+                      clock.Close()
+                  End Sub, Sub() Raise(Form.ClockIcon, "OnClick", EventArgs.Empty))
+
+        Assert.Equal(#7/7/2021 12:00:06 PM#, FileRow(FileA)._modifiedDate)
+    End Sub
+
+    <Fact>
     Public Sub CopyPasteMarkersAndUndo()
         LoadFolder(Tree)
         Answering(Sub(d)
@@ -207,24 +225,40 @@ Public Class DateEditorTests
         Assert.Equal(Old, File.GetLastWriteTime(FileA))
     End Sub
 
-    <Fact>
-    Public Sub RestoreFileBecomesPendingDatesAlsoAfterTheFolderMoved()
-        LoadFolder(Tree)
-        Dim restoreFile = Path.GetFullPath(AppState._pendingFile)
-        SetDates()
+    ''' <summary>Also for a tree directly under the root, whose parent path ends with the separator.</summary>
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub RestoreFileBecomesPendingDatesAlsoAfterTheFolderMoved(underTheRoot As Boolean)
+        Dim tree = Me.Tree
         Dim moved = Path.Combine(Profile.UseForThisProcess().Home, Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(moved)
-        Directory.Move(Tree, Path.Combine(moved, "tree"))
-        File.Move(restoreFile, Path.Combine(moved, "日時情報_tree.dat"))
-        Dim movedA = Path.Combine(moved, "tree", "a.txt")
-        File.SetLastWriteTime(movedA, #1/1/2022#)
+        If underTheRoot Then
+            tree = Path.Combine(Path.GetPathRoot(moved), Guid.NewGuid().ToString("N"))
+            moved = Path.Combine(Path.GetPathRoot(moved), Guid.NewGuid().ToString("N"))
+            Directory.CreateDirectory(tree)
+            File.WriteAllText(Path.Combine(tree, "a.txt"), "x")
+            File.SetLastWriteTime(Path.Combine(tree, "a.txt"), Old)
+        End If
+        Dim name = Path.GetFileName(tree)
+        Try
+            LoadFolder(tree)
+            Directory.CreateDirectory(moved)
+            File.Copy(AppState._originalTimesPath, Path.Combine(moved, "日時情報_" & name & ".dat"))
+            Directory.Move(tree, Path.Combine(moved, name))
+            Dim movedA = Path.Combine(moved, name, "a.txt")
+            File.SetLastWriteTime(movedA, #1/1/2022#)
 
-        LoadRestoreFile(Path.Combine(moved, "日時情報_tree.dat"))
+            LoadRestoreFile(Path.Combine(moved, "日時情報_" & name & ".dat"))
 
-        Assert.True(FileRow(movedA)._isHidden)
-        Assert.Equal(Old, FileRow(movedA)._modifiedDate)
-        SetDates()
-        Assert.Equal(Old, File.GetLastWriteTime(movedA))
+            Assert.True(FileRow(movedA)._isHidden)
+            Assert.Equal(Old, FileRow(movedA)._modifiedDate)
+            SetDates()
+            Assert.Equal(Old, File.GetLastWriteTime(movedA))
+        Finally
+            For Each made In {tree, moved}
+                If underTheRoot AndAlso Directory.Exists(made) Then Directory.Delete(made, True)
+            Next
+        End Try
     End Sub
 
     <Fact>
@@ -280,6 +314,58 @@ Public Class DateEditorTests
 
         Dim folders = AppState._fileRecords.Skip(1).Select(Function(r) Path.GetFileName(r._fileName))
         Assert.Equal({"tree", "A", "b", "z", "c"}, folders)
+    End Sub
+
+    <Fact>
+    Public Sub FoldersWithoutFilesListAndRestoreAfterALongerListHadARowSelected()
+        LoadFolder(Tree)
+        ClickRow(3, 0)
+        Dim folder = Path.GetDirectoryName(FileC)
+        File.Delete(FileC)
+        Directory.CreateDirectory(Path.Combine(folder, "d"))
+
+        LoadFolder(folder)
+        Assert.Equal({True, True}, AppState._taskSlots.Select(Function(s) s._isDone))
+        OpenMenu()
+        Assert.False(Form.ModifiedClockMenuItem.Enabled)
+
+        Dim restoreFile = Path.GetFullPath(AppState._pendingFile)
+        SetDates()
+        LoadRestoreFile(restoreFile)
+        Assert.Equal({True, True}, AppState._taskSlots.Select(Function(s) s._isDone))
+    End Sub
+
+    <Fact>
+    Public Sub ClosingWhileAFolderLoadsLeavesTheLoadRunning()
+        For i = 1 To 100
+            File.WriteAllText(Path.Combine(Tree, "f" & i & ".txt"), "x")
+        Next
+        Form.FolderDialog.SelectedPath = Tree
+        Dim busy As Boolean
+        Dim thrown As Exception = Nothing
+        Dim record As Threading.ThreadExceptionEventHandler = Sub(o, a) thrown = a.Exception
+        AddHandler Application.ThreadException, record
+        Dim shown = Answering(Sub(d)
+                                  If TypeOf d Is ExitDialog Then
+                                      busy = Form.BackgroundWorker1.IsBusy
+                                      DirectCast(d, ExitDialog).ExitButton.PerformClick()
+                                  Else
+                                      Press(d, "OK")
+                                  End If
+                              End Sub, Sub()
+                                           Form.LoadFolderButton.PerformClick()
+                                           Form.Close()
+                                           ' Stopped before the load ends, so the timer does not end the test run.
+                                           Form.RefreshTimer.Enabled = False
+                                       End Sub)
+        RemoveHandler Application.ThreadException, record
+
+        Assert.Equal(2, shown)
+        Assert.True(busy)
+        Assert.Null(thrown)
+        While Form.BackgroundWorker1.IsBusy
+            Application.DoEvents()
+        End While
     End Sub
 
     <Fact>

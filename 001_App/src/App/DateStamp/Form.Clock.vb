@@ -251,6 +251,7 @@ Public Class ClockForm
             End If
             Dim hourSet As Boolean = False
             Dim minuteSet As Boolean = False
+            Dim hourOLD As Integer = _hourHand
             Select Case 表示
                 Case ClockPart.Slot1
                     ' Right maps to 3 and the top to 12, which is folded to 0 below; 90 degrees
@@ -283,9 +284,7 @@ Public Class ClockForm
             End If
             If hourSet Then
                 ' Hours stay in 0–11, with _isPm holding the half of the day. Stepping between 11
-                ' and 0 in either direction flips AM and PM. hourOLD is Static, so it keeps the
-                ' last hour across drags.
-                Static hourOLD As Integer = -1
+                ' and 0 in either direction flips AM and PM. hourOLD is the hour before this move.
                 If _hourHand < 0 Then _hourHand = _hourHand + 12
                 If _hourHand >= 12 Then _hourHand = _hourHand - 12
                 If hourOLD <> _hourHand Then

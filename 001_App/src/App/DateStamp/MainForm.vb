@@ -1082,7 +1082,8 @@ Public Class MainForm
             If flst.Confirmed Then
 
                 ' isClosing makes DoWork call _worker.BeginExit and skip SaveRestoreFile, and
-                ' makes the timer call End when the work finishes.
+                ' makes the timer call End when the work finishes. A load still running reads
+                ' _isExporting when it is done, so the worker is started only when idle.
                 isClosing = True
                 closeStartTime = Now
 
@@ -1095,7 +1096,7 @@ Public Class MainForm
                 FileList.Visible = False
                 _isExporting = True
                 isBusy = True
-                BackgroundWorker1.RunWorkerAsync()
+                If Not BackgroundWorker1.IsBusy Then BackgroundWorker1.RunWorkerAsync()
                 RefreshTimer.Interval = 100
 
                 Exit Sub
@@ -1628,7 +1629,7 @@ sinpai:
         Me.CreatedClockMenuItem.Enabled = False
 
         Dim en2z As Integer
-        If 0 <= dragStartRow And dragStartRow <= _taskSlots.Length - 1 Then
+        If 0 <= selectedRow And selectedRow <= _taskSlots.Length - 1 Then
             If _taskSlots(selectedRow)._isDone = True Then
                 en2z = _taskSlots(selectedRow)._endIndex
                 With _fileRecords(en2z)

@@ -117,7 +117,12 @@ Namespace App.DateStamp
 
                 Dim st_b1 As Integer = nf_fd_count
 
-                Dim file_add() As String = System.IO.Directory.GetDirectories(folder_name_old)
+                Dim file_add() As String = {}
+                ' A folder the user may not open is listed, with nothing collected below it.
+                Try
+                    file_add = System.IO.Directory.GetDirectories(folder_name_old)
+                Catch ex As UnauthorizedAccessException
+                End Try
                 file_count_sub = file_add.Length
 
                 nf_fd_count = nf_fd_count + file_count_sub
@@ -208,7 +213,11 @@ nw1:
                     GoTo NE1
                 End If
 
-                file_add = System.IO.Directory.GetFiles(folder_name)
+                Try
+                    file_add = System.IO.Directory.GetFiles(folder_name)
+                Catch ex As UnauthorizedAccessException
+                    GoTo NE1
+                End Try
                 If file_add.Length = 0 Then
                     GoTo NE1
                 End If
@@ -451,12 +460,12 @@ NE1:
 
             Dim c_all As Integer
             ' One zero-based slot per folder and per file: 3 folders and 5 files give c_all 7,
-            ' slots 0 to 7.
+            ' slots 0 to 7. An empty item 1 is the placeholder of a scan without files.
             c_all = AppState._itemRecords.Length - 1 + AppState._fileRecords.Length - 1 - 1
 
-            If AppState._itemRecords.Length <= 2 Then
+            If AppState._itemRecords.Length = 2 Then
                 If AppState._itemRecords(1)._title = "" Then
-                    c_all = 0
+                    c_all = c_all - 1
                 End If
             End If
 
@@ -1532,12 +1541,13 @@ line_end:
 
                 ' Old-root prefixes are replaced by the new parent. Example: C:\work\photos\a.jpg
                 ' with root C:\work: Mid starts two past the root, skipping the backslash, and
-                ' gives photos\a.jpg, so the path becomes D:\backup\photos\a.jpg. Paths outside
+                ' gives photos\a.jpg, so the path becomes D:\backup\photos\a.jpg. A root that
+                ' ends with the separator, such as C:\, is measured without it. Paths outside
                 ' the root, or whose rewritten form does not exist, are kept.
                 n4 = file_ue_name
                 If Len(n4) > Len(nf_hukugen_folder_root) Then
                     If Mid(n4, 1, Len(nf_hukugen_folder_root)) = nf_hukugen_folder_root Then
-                        n09 = Mid(n4, Len(nf_hukugen_folder_root) + 2, (Len(n4) - Len(nf_hukugen_folder_root)))
+                        n09 = Mid(n4, Len(nf_hukugen_folder_root.TrimEnd(Path.DirectorySeparatorChar)) + 2, (Len(n4) - Len(nf_hukugen_folder_root)))
                         n09 = nf_hukugen_folder_add & Path.DirectorySeparatorChar & n09
                         If System.IO.Directory.Exists(n09) Then
                             file_ue_name = n09
@@ -1833,6 +1843,8 @@ line_end:
                     End If
                     If err_file Then
                         ' The heading is added once, before the first failing entry of its group.
+                    ' The empty item 1 that a scan without files leaves is no file to check.
+                    If path_work = "" Then Continue For
                         If midashi <> "" Then
                             DateErrorText = DateErrorText & vbCrLf & vbCrLf & midashi & vbCrLf & vbCrLf
                             midashi = ""
