@@ -222,10 +222,10 @@ Public Class ClockForm
             End If
             minOLD = min
             ' Distance from the start position, measured across the 0/60 seam when it is large.
-            ' For example, go_min 58 and min 2 give 56, then |58 - 60 - 2| = 4.
+            ' For example, go_min 58 and min 2 (or 2 and 58) give 56, then 60 - 56 = 4.
             Dim mindiff As Single = Math.Abs(go_min - min)
             If mindiff >= 30 Then
-                mindiff = Math.Abs(go_min - 60 - min)
+                mindiff = 60 - mindiff
             End If
             ' Coming back within 5 minutes of the start, with at least three quarters agreeing on
             ' direction, counts as one full turn and gives a carry of +1 or -1.
@@ -550,6 +550,9 @@ Public Class ClockForm
         jx = CInt(cx - sz0ms.Width / 2)
         jy = CInt(cy + sz0ms.Height / 2)
         e.Graphics.DrawString(clockY, fontL, F, jx, jy)
+        fontS.Dispose()
+        fontM.Dispose()
+        fontL.Dispose()
     End Sub
 
 

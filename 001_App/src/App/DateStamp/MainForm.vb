@@ -256,14 +256,14 @@ Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Stores only the name of the profile folder, the last segment of Desktop's parent, not its
-    ''' full path.
+    ''' Stores the folder that holds the profile folders, the parent of Desktop's parent, such as
+    ''' C:\Users.
     ''' </summary>
     Public Sub 用語設定()
 
         Dim UserAcountフォルダ As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Desktop)
         UserAcountフォルダ = System.IO.Path.GetDirectoryName(UserAcountフォルダ)
-        UserAcountフォルダ = System.IO.Path.GetFileName(UserAcountフォルダ)
+        UserAcountフォルダ = System.IO.Path.GetDirectoryName(UserAcountフォルダ)
         UserFolderName = UserAcountフォルダ
     End Sub
 
@@ -1076,6 +1076,7 @@ Public Class MainForm
             Dim flst As New ExitDialog
 
             flst.ShowDialog()
+            flst.Dispose()
             ' If the dialog is not confirmed, the flag is cleared and the window stays open.
             btn_create_flg = False
 
@@ -1424,6 +1425,7 @@ Public Class MainForm
             .Location = New Point(lx, ly)
             .ShowDialog()
             currentDate = ._startDate
+            .Dispose()
             If Not applyClock Then Exit Sub
             日付調整追加(DateField.Now, 0, 0, 0, 0, 0, 0)
             sub_theis()

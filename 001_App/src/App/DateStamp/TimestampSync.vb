@@ -616,8 +616,9 @@ NE2:
             If font2 > font1 Then
                 f = 13.3
                 Do
-                    font2 = graphics_work.MeasureString(mojiretu_work, _
-      New Font(AppState._logMessage, f)).Width
+                    Using font_step As New Font(AppState._logMessage, f)
+                        font2 = graphics_work.MeasureString(mojiretu_work, font_step).Width
+                    End Using
 
                     If font2 <= font1 Then
                         AppState._itemRecords(index)._scale = f
@@ -629,7 +630,9 @@ NE2:
             Else
                 AppState._itemRecords(index)._scale = -1
             End If
-
+            graphics_work.Dispose()
+            bitmap_work.Dispose()
+            font_work.Dispose()
 
         End Sub
 
@@ -726,8 +729,9 @@ NE2:
             If font2 > font1 Then
                 f = 13.3
                 Do
-                    font2 = graphics_work.MeasureString(mojiretu_work, _
-      New Font(AppState._logMessage, f)).Width
+                    Using font_step As New Font(AppState._logMessage, f)
+                        font2 = graphics_work.MeasureString(mojiretu_work, font_step).Width
+                    End Using
 
                     If font2 <= font1 Then
                         AppState._fileRecords(index)._ratio = f
@@ -739,6 +743,9 @@ NE2:
             Else
                 AppState._fileRecords(index)._ratio = -1
             End If
+            graphics_work.Dispose()
+            bitmap_work.Dispose()
+            font_work.Dispose()
 
         End Sub
 
@@ -769,7 +776,7 @@ NE2:
 
             yobi = Weekday(z, FirstDayOfWeek.Sunday)
 
-            week = WeekdayName(yobi, True, FirstDayOfWeek.System)
+            week = WeekdayName(yobi, True, FirstDayOfWeek.Sunday)
 
             Dim hz As String
 
@@ -801,6 +808,7 @@ NE2:
                 Do
                     If File.Exists(nf_file_name_w) Then
                         Threading.Thread.Sleep(1000)
+                        now1 = Now
                         ' Full-width colons stand in for ':' because ':' cannot appear in a
                         ' Windows file name.
                         npt = Format(now1, "yyyy-MM-dd HH：mm：ss")
@@ -1062,15 +1070,18 @@ NE:
                         ' 読み取り専用解除
                         fi_fileinfo.IsReadOnly = False
 
-                        If ._isMarked And writeCreated Then
-                            fi_fileinfo.CreationTime = ._createdDate
-                        End If
-                        If ._isHidden And writeModified Then
-                            fi_fileinfo.LastWriteTime = ._modifiedDate
-                        End If
-
-                        ' 読み取り専用
-                        fi_fileinfo.IsReadOnly = True
+                        ' A failed write still gets read-only back before the retry.
+                        Try
+                            If ._isMarked And writeCreated Then
+                                fi_fileinfo.CreationTime = ._createdDate
+                            End If
+                            If ._isHidden And writeModified Then
+                                fi_fileinfo.LastWriteTime = ._modifiedDate
+                            End If
+                        Finally
+                            ' 読み取り専用
+                            fi_fileinfo.IsReadOnly = True
+                        End Try
                     Else
 
                         If ._isMarked And writeCreated Then
@@ -1832,6 +1843,8 @@ line_end:
             For n1 = 1 To AppState._itemRecords.Length - 1
                 With AppState._itemRecords(n1)
                     path_work = ._title
+                    ' The empty item 1 that a scan without files leaves is no file to check.
+                    If path_work = "" Then Continue For
                     err_file = False
                     ' A disk time that differs from its target counts as a failure unless the
                     ' target's year is 1900 or 2099; those targets are never reported.
@@ -1843,8 +1856,6 @@ line_end:
                     End If
                     If err_file Then
                         ' The heading is added once, before the first failing entry of its group.
-                    ' The empty item 1 that a scan without files leaves is no file to check.
-                    If path_work = "" Then Continue For
                         If midashi <> "" Then
                             DateErrorText = DateErrorText & vbCrLf & vbCrLf & midashi & vbCrLf & vbCrLf
                             midashi = ""
