@@ -79,6 +79,50 @@ Public Class ClockAppTests
             Assert.Equal(2, again.PathTextBox.Lines.Count(Function(l) l <> ""))
             Assert.StartsWith("2021/07/07(", again.PathTextBox.Lines(0))
         End Using
+
+        ' A list of one entry, then an empty one, read back as saved.
+        Answering(Sub(d) Press(d, "OK"), Sub() Form.DeleteButton.PerformClick())
+        ReDim AppSettings.Arguments(0)
+        Using again As New MainForm
+            again.Show()
+            Assert.Equal(1, again.PathTextBox.Lines.Count(Function(l) l <> ""))
+            again.ModeTabs.SelectedTab = again.SettingsTab
+            Answering(Sub(d) Press(d, "OK"), Sub() again.DeleteButton.PerformClick())
+        End Using
+        ReDim AppSettings.Arguments(0)
+        Using again As New MainForm
+            again.Show()
+            Assert.Equal("", again.PathTextBox.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EvenSecondModeKeepsOneEntryForTimesInTheSameTwoSeconds()
+        Form.Show()
+        Form.ModeTabs.SelectedTab = Form.SettingsTab
+        AppSettings.IsBackupEnabled = True
+        Try
+            Insert(#7/7/2021 10:00:06 AM#)
+            Insert(#7/7/2021 10:00:07 AM#)
+        Finally
+            AppSettings.IsBackupEnabled = False
+        End Try
+
+        Assert.Equal({"2021/07/07(水) 10:00:06"}, AppSettings.Arguments)
+    End Sub
+
+    <Fact>
+    Public Sub SavedEntriesReadBackUnderACultureWithLongerWeekdayNamesAndMondayFirst()
+        Dim saved = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Try
+            WriteList("2021/07/07(Wed) 10:00:00")
+            Form.Show()
+
+            Assert.Equal({"2021/07/07(Wed) 10:00:00"}, AppSettings.Arguments)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = saved
+        End Try
     End Sub
 
     <Fact>
@@ -127,7 +171,14 @@ Public Class ClockAppTests
         Form.Show()
         Form.ModeTabs.SelectedTab = Form.SettingsTab
 
+        Dim text As New DragEventArgs(New DataObject(DataFormats.Text, "plain"), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
+        Raise(Form.PathTextBox, "OnDragEnter", text)
+        Assert.Equal(DragDropEffects.None, text.Effect)
+
         Dim data As New DataObject(DataFormats.FileDrop, New String() {dropped})
+        Dim entering As New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
+        Raise(Form.PathTextBox, "OnDragEnter", entering)
+        Assert.Equal(DragDropEffects.Copy, entering.Effect)
         Raise(Form.PathTextBox, "OnDragDrop", New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
 
         Assert.StartsWith("2021/07/07(", Form.PathTextBox.Lines(0))

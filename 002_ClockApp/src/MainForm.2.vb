@@ -15,11 +15,6 @@ Partial Public Class MainForm
 
 
     Private Sub InsertCurrentEntry()
-        ' ContainsCurrentEntry also sets _currentLine to the matching line. Duplicates are
-        ' compared at one-second resolution through the formatted text.
-        If ContainsCurrentEntry() Then Return
-
-
         Dim lastIndex, shiftLast, lineIndex As Integer
         Dim entry As String
         Dim caretIndex, evenSecond As Integer
@@ -33,6 +28,9 @@ Partial Public Class MainForm
             roundedTime = New DateTime(AppSettings.LastCheckTime.Year, AppSettings.LastCheckTime.Month, AppSettings.LastCheckTime.Day, AppSettings.LastCheckTime.Hour, AppSettings.LastCheckTime.Minute, evenSecond)
             AppSettings.LastCheckTime = roundedTime
         End If
+        ' ContainsCurrentEntry also sets _currentLine to the matching line. Duplicates are
+        ' compared at one-second resolution through the formatted text, after the rounding.
+        If ContainsCurrentEntry() Then Return
 
         entry = FormatEntry(AppSettings.LastCheckTime)
         lineIndex = 0
@@ -105,10 +103,12 @@ Partial Public Class MainForm
         End If
 
         lastIndex = CInt(AppSettings.Arguments.Length) - 1
-        ' Removing the only entry leaves one empty slot, the empty-list marker, and returns here.
+        ' Removing the only entry leaves one empty slot, the empty-list marker, saves it and
+        ' returns here.
         If lastIndex = 0 Then
             AppSettings.Arguments(0) = ""
             Me.PathTextBox.Text = ""
+            SaveToFile()
             Return
         End If
 
@@ -207,9 +207,9 @@ Partial Public Class MainForm
         weekdayNumber = Weekday(value, FirstDayOfWeek.Sunday)
 
         weekdayIndex = CInt(weekdayNumber)
-        ' The abbreviated name comes from the system culture, so the entry width and the offsets
-        ' ParseEntry uses depend on it.
-        weekdayText = WeekdayName(weekdayIndex, True, FirstDayOfWeek.System)
+        ' The abbreviated name comes from the system culture, so the entry width depends on it;
+        ' ParseEntry finds the time after the closing bracket.
+        weekdayText = WeekdayName(weekdayIndex, True, FirstDayOfWeek.Sunday)
 
         result = yearText & "/" & monthText & "/" & dayText & "(" & weekdayText & ") " & hourText & ":" & minuteText & ":" & secondText
 
@@ -237,7 +237,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub HandleDragEnter(ByVal sender As Object, ByVal e As DragEventArgs) Handles PathTextBox.DragEnter
-        e.Effect = DragDropEffects.Copy
+        e.Effect = If(e.Data.GetDataPresent(DataFormats.FileDrop), DragDropEffects.Copy, DragDropEffects.None)
     End Sub
 
     Private Sub RestoreCaretFocus(ByVal sender As Object, ByVal e As EventArgs) Handles PathTextBox.MouseEnter
@@ -414,15 +414,17 @@ Partial Public Class MainForm
         Dim evenSecond As Integer
 
         Try
-            ' These fixed offsets assume the FormatEntry layout with a one-character weekday, e.g.
-            ' "2021/07/07(月) 10:00:00" has seconds at 21-22.
+            ' These offsets follow the FormatEntry layout. The time starts two past the ")" that
+            ' closes the weekday, whatever its length, e.g. "2021/07/07(月) 10:00:00" has seconds at
+            ' 21-22.
+            Dim weekdayEnd As Integer = InStr(entry, ")")
             yearText = Mid(entry, 1, 4)
             monthText = Mid(entry, 6, 2)
             dayText = Mid(entry, 9, 2)
 
-            hourText = Mid(entry, 15, 2)
-            minuteText = Mid(entry, 18, 2)
-            secondText = Mid(entry, 21, 2)
+            hourText = Mid(entry, weekdayEnd + 2, 2)
+            minuteText = Mid(entry, weekdayEnd + 5, 2)
+            secondText = Mid(entry, weekdayEnd + 8, 2)
 
             If AppSettings.IsBackupEnabled Then
                 evenSecond = CInt(Val(secondText))
@@ -536,7 +538,7 @@ Partial Public Class MainForm
             fileLine = LineInput(fileNumber)
             count = CInt(Val(fileLine))
 
-            If count > 0 Then
+            If count >= 0 Then
                 ' The clamp to index 20 allows at most 21 entries, the same cap InsertCurrentEntry
                 ' keeps.
                 If count >= 20 Then
@@ -546,7 +548,8 @@ Partial Public Class MainForm
                 Dim entryTime As DateTime
                 For j As Integer = 0 To count
                     fileLine = LineInput(fileNumber)
-                    If fileLine = "end" Then
+                    ' An empty list is saved as one blank line, which leaves the list as it was.
+                    If fileLine = "end" Or fileLine = "" Then
                         Exit For
                     End If
                     ' Each line is parsed and reformatted, so the weekday is recomputed and, with
