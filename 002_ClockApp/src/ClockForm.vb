@@ -234,11 +234,11 @@ Public Class ClockForm
         End If
         MinX5Now_old = MinX5Now
         Dim gap As Single
-        ' Distance from the press point on the dial. Pressed at 58 and now at 2: 56 becomes |58 -
-        ' 60 - 2| = 4.
+        ' Distance from the press point on the dial. Pressed at 58 and now at 2, or at 2 and now
+        ' at 58: 56 becomes 60 - 56 = 4.
         gap = Math.Abs(MinX5Sv - MinX5Now)
         If gap >= 30 Then
-            gap = Math.Abs(MinX5Sv - 60 - MinX5Now)
+            gap = 60 - gap
         End If
         ' A lap counts only once the pointer is back within 5 steps of the press point. The
         ' quarter flags are then cleared, so the next lap must be made in full.
@@ -565,7 +565,9 @@ Finish:
         y2 = yd + StringSize3.Height / 2
 
         e.Graphics.DrawString(time, font_Big, PenColor, x2, y2)
-
+        font_1.Dispose()
+        font_3.Dispose()
+        font_Big.Dispose()
     End Sub
 
     ''' <summary>

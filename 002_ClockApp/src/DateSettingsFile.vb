@@ -106,33 +106,38 @@ Partial Public Class DateSettingsFile
 		Do
 			xm = FreeFile()
 			FileOpen(xm, DataFileName, OpenMode.Input)
-			Input(xm, CNReadstr)
-			If CNReadstr <> CNSHead Then
-				CheckResult = 1
-			Else
-				'****************
-				'前設定行数検出
-				'****************
-				w = 0
-				' Counts each item Input returns after the header, end marker included; Input
-				' splits on commas, so a date line adds six.
-				While CNReadstr <> CNSEnd
-					Input(xm, CNReadstr)
-					w += 1
-				End While
+			' A file cut short before its count reads past its end and is rebuilt like a bad count.
+			Try
 				Input(xm, CNReadstr)
-				CNSreadwork = CInt(Val(CNReadstr))
-				' A stored count outside 0 to 199 fails before any comparison.
-				If CNSreadwork < 0 Or CNSreadwork >= 200 Then
-					CheckResult = 2
+				If CNReadstr <> CNSHead Then
+					CheckResult = 1
 				Else
-					If CNSreadwork <> w Then
+					'****************
+					'前設定行数検出
+					'****************
+					w = 0
+					' Counts each item Input returns after the header, end marker included; Input
+					' splits on commas, so a date line adds six.
+					While CNReadstr <> CNSEnd
+						Input(xm, CNReadstr)
+						w += 1
+					End While
+					Input(xm, CNReadstr)
+					CNSreadwork = CInt(Val(CNReadstr))
+					' A stored count outside 0 to 199 fails before any comparison.
+					If CNSreadwork < 0 Or CNSreadwork >= 200 Then
 						CheckResult = 2
 					Else
-						CheckResult = 0
+						If CNSreadwork <> w Then
+							CheckResult = 2
+						Else
+							CheckResult = 0
+						End If
 					End If
 				End If
-			End If
+			Catch ex As System.IO.EndOfStreamException
+				CheckResult = 2
+			End Try
 			FileClose(xm)
 			If CheckResult = 0 Then
 				LineCount = w

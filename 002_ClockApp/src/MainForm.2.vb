@@ -662,9 +662,7 @@ Partial Public Class MainForm
 
         currentTime = Now
         hourValue = currentTime.Hour
-        currentTime = Now
         minuteValue = currentTime.Minute
-        currentTime = Now
         secondValue = currentTime.Second
 
         If hourValue >= 12 Then

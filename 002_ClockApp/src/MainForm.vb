@@ -79,9 +79,9 @@ Partial Public Class MainForm
         End If
 
         e.Graphics.DrawEllipse(Pens.Gray, 0, 0, width - 1, height - 1)
-        e.Graphics.DrawEllipse(Pens.Gray, centerX - InnerRingRadius, centerX - InnerRingRadius, InnerRingRadius * 2, InnerRingRadius * 2)
-        e.Graphics.DrawEllipse(Pens.Gray, centerX - MiddleRingRadius, centerX - MiddleRingRadius, MiddleRingRadius * 2, MiddleRingRadius * 2)
-        e.Graphics.DrawEllipse(Pens.Gray, centerX - OuterRingRadius, centerX - OuterRingRadius, OuterRingRadius * 2, OuterRingRadius * 2)
+        e.Graphics.DrawEllipse(Pens.Gray, centerX - InnerRingRadius, centerY - InnerRingRadius, InnerRingRadius * 2, InnerRingRadius * 2)
+        e.Graphics.DrawEllipse(Pens.Gray, centerX - MiddleRingRadius, centerY - MiddleRingRadius, MiddleRingRadius * 2, MiddleRingRadius * 2)
+        e.Graphics.DrawEllipse(Pens.Gray, centerX - OuterRingRadius, centerY - OuterRingRadius, OuterRingRadius * 2, OuterRingRadius * 2)
 
         ' One sixtieth of a turn in radians (6 degrees), the step for one minute or second. Hour
         ' marks use five steps.
@@ -103,10 +103,10 @@ Partial Public Class MainForm
             ' Subtracting 15 steps turns angle 0 from 3 o'clock to 12 o'clock. Because screen y
             ' points down, angles increase clockwise. For i = 3 the angle is 0 and the mark falls
             ' at 3 o'clock.
-            x1 = CInt(centerX + Math.Cos(i * stepAngle * 5 - stepAngle * 15) * centerY)
-            y1 = CInt(centerY + Math.Sin(i * stepAngle * 5 - stepAngle * 15) * centerX)
-            x2 = CInt(centerX + Math.Cos(i * stepAngle * 5 - stepAngle * 15) * (centerY - 5 * ScaleX))
-            y2 = CInt(centerY + Math.Sin(i * stepAngle * 5 - stepAngle * 15) * (centerX - 5 * ScaleX))
+            x1 = CInt(centerX + Math.Cos(i * stepAngle * 5 - stepAngle * 15) * centerX)
+            y1 = CInt(centerY + Math.Sin(i * stepAngle * 5 - stepAngle * 15) * centerY)
+            x2 = CInt(centerX + Math.Cos(i * stepAngle * 5 - stepAngle * 15) * (centerX - 5 * ScaleX))
+            y2 = CInt(centerY + Math.Sin(i * stepAngle * 5 - stepAngle * 15) * (centerY - 5 * ScaleX))
             penWidth = 3 * ScaleX
             e.Graphics.DrawLine(New Pen(Color.LightGray, penWidth), x1, y1, x2, y2)
 
@@ -275,6 +275,9 @@ Partial Public Class MainForm
         ' The time text sits below the centre, with its top half a line height down.
         y1 = centerY + timeSize.Height / 2
         e.Graphics.DrawString(timeText, largeFont, shadeBrush, x1, y1)
+        smallFont.Dispose()
+        middleFont.Dispose()
+        largeFont.Dispose()
     End Sub
 
     ''' <summary>
