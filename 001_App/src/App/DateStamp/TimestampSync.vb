@@ -616,9 +616,8 @@ NE2:
             If font2 > font1 Then
                 f = 13.3
                 Do
-                    Using font_step As New Font(AppState._logMessage, f)
-                        font2 = graphics_work.MeasureString(mojiretu_work, font_step).Width
-                    End Using
+                    font2 = graphics_work.MeasureString(mojiretu_work, _
+      New Font(AppState._logMessage, f)).Width
 
                     If font2 <= font1 Then
                         AppState._itemRecords(index)._scale = f
@@ -630,9 +629,7 @@ NE2:
             Else
                 AppState._itemRecords(index)._scale = -1
             End If
-            graphics_work.Dispose()
-            bitmap_work.Dispose()
-            font_work.Dispose()
+
 
         End Sub
 
@@ -729,9 +726,8 @@ NE2:
             If font2 > font1 Then
                 f = 13.3
                 Do
-                    Using font_step As New Font(AppState._logMessage, f)
-                        font2 = graphics_work.MeasureString(mojiretu_work, font_step).Width
-                    End Using
+                    font2 = graphics_work.MeasureString(mojiretu_work, _
+      New Font(AppState._logMessage, f)).Width
 
                     If font2 <= font1 Then
                         AppState._fileRecords(index)._ratio = f
@@ -743,9 +739,6 @@ NE2:
             Else
                 AppState._fileRecords(index)._ratio = -1
             End If
-            graphics_work.Dispose()
-            bitmap_work.Dispose()
-            font_work.Dispose()
 
         End Sub
 
