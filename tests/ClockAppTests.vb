@@ -286,6 +286,12 @@ Public Class ClockAppTests
             press(MouseButtons.Left, CInt(r), 0, "OnMouseDown")
             press(MouseButtons.Left, CInt(r), 0, "OnMouseMove")
             Assert.Equal(3, clock.Hour)
+            ' An hour handed in, then moved straight across 12, switches the half of the day.
+            clock.Hour = 11
+            press(MouseButtons.Left, 0, -CInt(r), "OnMouseDown")
+            press(MouseButtons.Left, 0, -CInt(r), "OnMouseMove")
+            Assert.Equal(0, clock.Hour)
+            Assert.False(clock.IsAfternoon)
             r = center * 0.9
             press(MouseButtons.Left, -CInt(r), 0, "OnMouseDown")
             press(MouseButtons.Left, -CInt(r), 0, "OnMouseMove")

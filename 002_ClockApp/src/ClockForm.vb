@@ -256,6 +256,8 @@ Public Class ClockForm
             End If
         End If
 
+        ' The hour before this move, for the AM/PM switch in HourCheck.
+        Dim LastHour As Integer = Hour
         Select Case pos_mouse
             Case 1
                 ' The same on a 12-step dial: 270 / 30 + 3 = 12, which HourCheck wraps to 0. This
@@ -279,7 +281,6 @@ Public Class ClockForm
                 GoTo Finish
         End Select
 HourCheck:
-        Static LastHour As Integer = -1
         If Hour < 0 Then Hour = Hour + 12
         If Hour >= 12 Then Hour = Hour - 12
         '0時と11時をまたいだら午前午後を切り替える
