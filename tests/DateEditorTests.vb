@@ -337,33 +337,28 @@ Public Class DateEditorTests
 
     <Fact>
     Public Sub ClosingWhileAFolderLoadsLeavesTheLoadRunning()
+        For i = 1 To 100
+            File.WriteAllText(Path.Combine(Tree, "f" & i & ".txt"), "x")
+        Next
         Form.FolderDialog.SelectedPath = Tree
         Dim busy As Boolean
         Dim thrown As Exception = Nothing
         Dim record As Threading.ThreadExceptionEventHandler = Sub(o, a) thrown = a.Exception
-        Dim pause = AppState._progressValue
-        ' Two seconds between the load's stages keep it running while the exit is confirmed.
-        AppState._progressValue = 1000
         AddHandler Application.ThreadException, record
-        Dim shown As Integer
-        Try
-            shown = Answering(Sub(d)
-                                      If TypeOf d Is ExitDialog Then
-                                          busy = Form.BackgroundWorker1.IsBusy
-                                          DirectCast(d, ExitDialog).ExitButton.PerformClick()
-                                      Else
-                                          Press(d, "OK")
-                                      End If
-                                  End Sub, Sub()
-                                               Form.LoadFolderButton.PerformClick()
-                                               Form.Close()
-                                               ' Stopped before the load ends, so the timer does not end the test run.
-                                               Form.RefreshTimer.Enabled = False
-                                           End Sub)
-        Finally
-            RemoveHandler Application.ThreadException, record
-            AppState._progressValue = pause
-        End Try
+        Dim shown = Answering(Sub(d)
+                                  If TypeOf d Is ExitDialog Then
+                                      busy = Form.BackgroundWorker1.IsBusy
+                                      DirectCast(d, ExitDialog).ExitButton.PerformClick()
+                                  Else
+                                      Press(d, "OK")
+                                  End If
+                              End Sub, Sub()
+                                           Form.LoadFolderButton.PerformClick()
+                                           Form.Close()
+                                           ' Stopped before the load ends, so the timer does not end the test run.
+                                           Form.RefreshTimer.Enabled = False
+                                       End Sub)
+        RemoveHandler Application.ThreadException, record
 
         Assert.Equal(2, shown)
         Assert.True(busy)
