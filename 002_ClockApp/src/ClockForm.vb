@@ -290,7 +290,6 @@ HourCheck:
             ElseIf LastHour = 11 And Hour = 0 Then
                 IsAfternoon = Not IsAfternoon
             End If
-            LastHour = Hour
         End If
         GoTo Finish
 MinuteCheck:

@@ -293,7 +293,6 @@ Public Class ClockForm
                     ElseIf hourOLD = 11 And _hourHand = 0 Then
                         _isPm = Not _isPm
                     End If
-                    hourOLD = _hourHand
                 End If
             End If
             MinuteUp = 0
