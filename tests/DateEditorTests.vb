@@ -81,8 +81,8 @@ Public Class DateEditorTests
         Raise(Form.FileList, "OnClick", EventArgs.Empty)
     End Sub
 
-    Private Shared Function FileRow(fullPath As String) As AppState.ListItem
-        Return AppState._itemRecords.First(Function(r) r._title IsNot Nothing AndAlso Path.GetFullPath(r._title) = fullPath)
+    Private Shared Function FileRow(fullPath As String) As AppState.FileRecord
+        Return AppState._fileRecords.First(Function(r) r._path IsNot Nothing AndAlso Path.GetFullPath(r._path) = fullPath)
     End Function
 
     Private Sub OpenMenu()
@@ -93,9 +93,9 @@ Public Class DateEditorTests
     Public Sub LoadListsTheTreeAndLogsItsTimes()
         LoadFolder(Tree)
 
-        Assert.Equal(4, AppState._taskSlots.Length)
-        Assert.Equal({True, False, True, False}, AppState._taskSlots.Select(Function(s) s._isDone))
-        Assert.Equal(_worker.FormatDate(Old), FileRow(FileA)._note)
+        Assert.Equal(4, AppState._rows.Length)
+        Assert.Equal({True, False, True, False}, AppState._rows.Select(Function(s) s._isFolder))
+        Assert.Equal(_worker.FormatDate(Old), FileRow(FileA)._modifiedText)
         Assert.Contains(FileC, File.ReadAllText(AppState._originalTimesPath, Text.Encoding.Unicode))
         Assert.Equal(Path.Combine(Path.GetDirectoryName(Tree), "日時情報_tree.dat"), Path.GetFullPath(AppState._pendingFile))
     End Sub
@@ -110,7 +110,7 @@ Public Class DateEditorTests
         Form.YearUpDown.Value = 2020
         Form.DayComboBox.SelectedIndex = 30
         Assert.Equal(#7/31/2020 10:00:06 AM#, FileRow(FileA)._modifiedDate)
-        Assert.True(FileRow(FileA)._isHidden)
+        Assert.True(FileRow(FileA)._modifiedChanged)
         Form.MonthComboBox.SelectedIndex = 1
         Assert.Equal(#7/31/2020 10:00:06 AM#, FileRow(FileA)._modifiedDate)
     End Sub
@@ -136,7 +136,7 @@ Public Class DateEditorTests
         Assert.Equal(Today, created.Date)
         Assert.Equal(30, created.Minute)
         Assert.True(created.Hour >= 12)
-        Assert.True(FileRow(FileA)._isMarked)
+        Assert.True(FileRow(FileA)._createdChanged)
 
         ClickRow(3, 2)
         OpenMenu()
@@ -180,8 +180,8 @@ Public Class DateEditorTests
         Form.CopyModifiedMenuItem.PerformClick()
         Form.SetMarkerFromFolderMenuItem.PerformClick()
         Form.PasteModifiedRangeMenuItem.PerformClick()
-        Assert.True(FileRow(FileA)._isHidden)
-        Assert.True(AppState._fileRecords(1)._isReadOnly)
+        Assert.True(FileRow(FileA)._modifiedChanged)
+        Assert.True(AppState._folderRecords(1)._modifiedChanged)
         Assert.Equal(#1/2/2020#, FileRow(FileC)._modifiedDate.Date)
 
         ClickRow(3, 0)
@@ -189,17 +189,17 @@ Public Class DateEditorTests
         OpenMenu()
         Form.UndoCreatedMenuItem.PerformClick()
         Assert.Equal(Old, File.GetLastWriteTime(FileC))
-        Assert.True(FileRow(FileC)._isHidden)
+        Assert.True(FileRow(FileC)._modifiedChanged)
         OpenMenu()
         Assert.True(Form.UndoModifiedMenuItem.Enabled)
         Form.UndoModifiedMenuItem.PerformClick()
         Assert.Equal(Old, FileRow(FileC)._modifiedDate)
-        Assert.False(FileRow(FileC)._isHidden)
+        Assert.False(FileRow(FileC)._modifiedChanged)
 
         Form.MarkAllMenuItem.PerformClick()
         Form.UndoModifiedRangeMenuItem.PerformClick()
-        Assert.False(AppState._fileRecords(1)._isReadOnly)
-        Assert.False(FileRow(FileA)._isHidden)
+        Assert.False(AppState._folderRecords(1)._modifiedChanged)
+        Assert.False(FileRow(FileA)._modifiedChanged)
     End Sub
 
     <Fact>
@@ -250,7 +250,7 @@ Public Class DateEditorTests
 
             LoadRestoreFile(Path.Combine(moved, "日時情報_" & name & ".dat"))
 
-            Assert.True(FileRow(movedA)._isHidden)
+            Assert.True(FileRow(movedA)._modifiedChanged)
             Assert.Equal(Old, FileRow(movedA)._modifiedDate)
             SetDates()
             Assert.Equal(Old, File.GetLastWriteTime(movedA))
@@ -312,7 +312,7 @@ Public Class DateEditorTests
         Next
         LoadFolder(Tree)
 
-        Dim folders = AppState._fileRecords.Skip(1).Select(Function(r) Path.GetFileName(r._fileName))
+        Dim folders = AppState._folderRecords.Skip(1).Select(Function(r) Path.GetFileName(r._path))
         Assert.Equal({"tree", "A", "b", "z", "c"}, folders)
     End Sub
 
@@ -325,14 +325,14 @@ Public Class DateEditorTests
         Directory.CreateDirectory(Path.Combine(folder, "d"))
 
         LoadFolder(folder)
-        Assert.Equal({True, True}, AppState._taskSlots.Select(Function(s) s._isDone))
+        Assert.Equal({True, True}, AppState._rows.Select(Function(s) s._isFolder))
         OpenMenu()
         Assert.False(Form.ModifiedClockMenuItem.Enabled)
 
         Dim restoreFile = Path.GetFullPath(AppState._pendingFile)
         SetDates()
         LoadRestoreFile(restoreFile)
-        Assert.Equal({True, True}, AppState._taskSlots.Select(Function(s) s._isDone))
+        Assert.Equal({True, True}, AppState._rows.Select(Function(s) s._isFolder))
     End Sub
 
     <Fact>

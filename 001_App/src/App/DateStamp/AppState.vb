@@ -28,58 +28,58 @@ Module AppState
     ''' This is a value type. Changing a field through a local copy leaves the array element
     ''' unchanged, so assign back or index the array directly.
     ''' </summary>
-    Structure FileRecord
-        Public _fileName As String
-        Public _attributes As Integer
-        Public _fileSize As Integer
-        Public _flags As Integer
-        Public _folderPath As String
-        Public _displayName As String
-        Public _extension As String
-        Public _ratio As Single
+    Structure FolderRecord
+        Public _path As String
+        Public _depth As Integer
+        Public _firstFile As Integer
+        Public _lastFile As Integer
+        Public _name As String
+        Public _middleCutName As String
+        Public _frontName As String
+        Public _fontSize As Single
         Public _createdAt As Date
         Public _modifiedAt As Date
-        Public _accessedAt As Date
+        Public _originalCreatedAt As Date
         Public _originalModifiedAt As Date
-        Public _reserved As String
-        Public _comment As String
-        Public _isSelected As Boolean
-        Public _isReadOnly As Boolean
+        Public _createdText As String
+        Public _modifiedText As String
+        Public _createdChanged As Boolean
+        Public _modifiedChanged As Boolean
     End Structure
 
-    Structure ListItem
-        Public _title As String
-        Public _rowIndex As Integer
-        Public _iconIndex As Integer
-        Public _subPath As String
+    Structure FileRecord
+        Public _path As String
+        Public _folderIndex As Integer
+        Public _depth As Integer
+        Public _extension As String
         Public _byteSize As Long
         Public _typeName As String
-        Public _sourcePath As String
+        Public _name As String
         Public _icon As System.Drawing.Bitmap
-        Public _tooltip As String
-        Public _description As String
-        Public _scale As Single
+        Public _middleCutName As String
+        Public _frontName As String
+        Public _fontSize As Single
         Public _createdDate As Date
         Public _modifiedDate As Date
-        Public _accessedDate As Date
-        Public _originalDate As Date
-        Public _spare As String
-        Public _note As String
-        Public _isMarked As Boolean
-        Public _isHidden As Boolean
+        Public _originalCreatedDate As Date
+        Public _originalModifiedDate As Date
+        Public _createdText As String
+        Public _modifiedText As String
+        Public _createdChanged As Boolean
+        Public _modifiedChanged As Boolean
     End Structure
 
-    Structure TaskSlot
-        Public _isDone As Boolean
-        Public _startIndex As Integer
-        Public _endIndex As Integer
+    Structure ListRow
+        Public _isFolder As Boolean
+        Public _fileIndex As Integer
+        Public _folderIndex As Integer
     End Structure
     ''' <summary>
     ''' "(1)" is the upper bound, so each of these arrays starts with two elements, indices 0 and 1.
     ''' </summary>
+    Public _folderRecords(1) As FolderRecord
     Public _fileRecords(1) As FileRecord
-    Public _itemRecords(1) As ListItem
-    Public _taskSlots(1) As TaskSlot
+    Public _rows(1) As ListRow
     Public _headerRows As Integer = 5
     Public _sortOrder As Integer = 2
     Public _fileMode As Integer = 1

@@ -38,8 +38,8 @@ Public Class MainForm
     ''' </summary>
     Private editMode As Integer = 0
     ''' <summary>
-    ''' 0 uses the per-entry font field, 1 the _displayName/_tooltip text and 2 the
-    ''' _extension/_description text.
+    ''' 0 uses the per-entry font field, 1 the _middleCutName text and 2 the
+    ''' _frontName text.
     ''' </summary>
     Private nameMode As Integer = 1
     Private suppressEvents As Boolean = False
@@ -52,7 +52,7 @@ Public Class MainForm
     Private copiedCreated As DateTime = Now
     Private copiedModified As DateTime = Now
     ''' <summary>
-    ''' Inclusive row range into _taskSlots, used by the range paste and undo items.
+    ''' Inclusive row range into _rows, used by the range paste and undo items.
     ''' </summary>
     Private markerStart As Integer = 0
     Private markerEnd As Integer = 0
@@ -278,13 +278,13 @@ Public Class MainForm
         If _isRefreshing Then
             _worker.Run(FolderPath)
             markerStart = 0
-            ' After each load the marker spans every row, from 0 to the last _taskSlots index.
-            markerEnd = _taskSlots.Length - 1
+            ' After each load the marker spans every row, from 0 to the last _rows index.
+            markerEnd = _rows.Length - 1
         End If
         If _hasChanges Then
             _worker.RestoreFromLog(FolderPath)
             markerStart = 0
-            markerEnd = _taskSlots.Length - 1
+            markerEnd = _rows.Length - 1
         End If
         If _isExporting Then
             _worker.ApplyFolderTimes()
@@ -309,31 +309,31 @@ Public Class MainForm
 
         Dim s As String = ""
         Dim i As Integer
-        For i = 0 To _fileRecords.Length - 1
-            s = s & _fileRecords(i)._createdAt & "  " & _fileRecords(i)._modifiedAt & "  " & _fileRecords(i)._fileName & vbCrLf
+        For i = 0 To _folderRecords.Length - 1
+            s = s & _folderRecords(i)._createdAt & "  " & _folderRecords(i)._modifiedAt & "  " & _folderRecords(i)._path & vbCrLf
         Next i
 
-        For i = 0 To _itemRecords.Length - 1
-            s = s & _itemRecords(i)._createdDate & "  " & _itemRecords(i)._modifiedDate & "  " & _itemRecords(i)._title & vbCrLf
+        For i = 0 To _fileRecords.Length - 1
+            s = s & _fileRecords(i)._createdDate & "  " & _fileRecords(i)._modifiedDate & "  " & _fileRecords(i)._path & vbCrLf
         Next i
         DateTextBox.Text = s
 
         s = ""
-        Dim baseIndent As Integer = _itemRecords(0)._iconIndex
+        Dim baseIndent As Integer = _fileRecords(0)._depth
         If baseIndent = 0 Then
-            baseIndent = _itemRecords(1)._iconIndex
+            baseIndent = _fileRecords(1)._depth
         End If
         Dim firstIndex, lastIndex As Integer
 
-        For i = 1 To _fileRecords.Length - 1
-            s = s & _fileRecords(i)._fileName & "  " & _fileRecords(i)._fileSize & " " & _fileRecords(i)._flags & vbCrLf
+        For i = 1 To _folderRecords.Length - 1
+            s = s & _folderRecords(i)._path & "  " & _folderRecords(i)._firstFile & " " & _folderRecords(i)._lastFile & vbCrLf
 
-            firstIndex = _fileRecords(i)._fileSize
-            lastIndex = _fileRecords(i)._flags
+            firstIndex = _folderRecords(i)._firstFile
+            lastIndex = _folderRecords(i)._lastFile
             If firstIndex > 0 And lastIndex > 0 Then
                 Dim k As Integer
                 For k = firstIndex To lastIndex
-                    s = s & Space(_itemRecords(k)._iconIndex - baseIndent + 2) & " " & _itemRecords(k)._sourcePath & vbCrLf
+                    s = s & Space(_fileRecords(k)._depth - baseIndent + 2) & " " & _fileRecords(k)._name & vbCrLf
                 Next
             End If
         Next i
@@ -392,7 +392,7 @@ Public Class MainForm
 
                 ' The scroll range is the folder count plus the file count, minus 5, floored at 0.
                 ' For example, 41 folder records and 201 item records give 40 + 200 − 5 = 235.
-                Dim ic As Integer = _fileRecords.Length - 1 + _itemRecords.Length - 1 - 5
+                Dim ic As Integer = _folderRecords.Length - 1 + _fileRecords.Length - 1 - 5
                 If ic < 0 Then ic = 0
                 FileScrollBar.Maximum = ic
             End If
@@ -441,16 +441,16 @@ Public Class MainForm
 
         Dim R As Integer = Int((e.Y - rowHeight * 0) / rowHeight) + topRow - 1
         If R < 0 Then Exit Sub
-        If R > _taskSlots.Length - 1 Then R = _taskSlots.Length - 1
+        If R > _rows.Length - 1 Then R = _rows.Length - 1
 
-        If _taskSlots(R)._isDone = True Then
-            Dim P As Integer = _taskSlots(R)._endIndex
+        If _rows(R)._isFolder = True Then
+            Dim P As Integer = _rows(R)._folderIndex
             ' A row with an empty name is not selectable.
-            If _fileRecords(P)._fileName = "" Then Exit Sub
+            If _folderRecords(P)._path = "" Then Exit Sub
 
         Else
-            Dim Q As Integer = _taskSlots(R)._startIndex
-            If _itemRecords(Q)._title = "" Then Exit Sub
+            Dim Q As Integer = _rows(R)._fileIndex
+            If _fileRecords(Q)._path = "" Then Exit Sub
 
         End If
 
@@ -542,7 +542,7 @@ Public Class MainForm
         If iflg = True Then
             ' topRow is kept at or below the last index minus 10, and at or above 0. The lower
             ' bound is applied last, so it wins for short lists.
-            If topRow > _taskSlots.Length - 1 - 10 Then topRow = _taskSlots.Length - 1 - 10
+            If topRow > _rows.Length - 1 - 10 Then topRow = _rows.Length - 1 - 10
             If topRow < 0 Then topRow = 0
             DateEditPanel.Visible = False
             FileScrollBar.Value = topRow
@@ -624,7 +624,7 @@ Public Class MainForm
         End If
         ' The fonts are static and fitted only once per load; resetFonts forces a refit. The list
         ' font is the largest size, from 40 down in steps of 0.1, whose "あ" is shorter than a row.
-        ' The header font is then shrunk in whole points until _fileRecords(1)._fileName fits the
+        ' The header font is then shrunk in whole points until _folderRecords(1)._path fits the
         ' width. Setting the loop variable to 0 or below ends each loop.
         If Not fontChecked Then
             fontChecked = True
@@ -641,7 +641,7 @@ Public Class MainForm
                     trySize = 0
                 End If
             Next
-            Dim topName As String = _fileRecords(1)._fileName
+            Dim topName As String = _folderRecords(1)._path
             For k As Integer = CInt(fitSize) To 4 Step -1
                 Dim nameFont As New System.Drawing.Font(System.Windows.Forms.Control.DefaultFont.Name, k)
                 Dim szn As SizeF = e.Graphics.MeasureString(topName, nameFont)
@@ -654,7 +654,7 @@ Public Class MainForm
         End If
 
         Dim HH As Integer = 2
-        If HH < _fileRecords.Length - 1 Then HH = _fileRecords.Length - 1
+        If HH < _folderRecords.Length - 1 Then HH = _folderRecords.Length - 1
         Dim xu As Integer = rowHeight
         Dim sx As Integer = 0
         Dim sy As Integer = 0
@@ -663,7 +663,7 @@ Public Class MainForm
         Dim Py As Single
         Dim szt As SizeF
 
-        strks = _fileRecords(1)._fileName
+        strks = _folderRecords(1)._path
         szt = e.Graphics.MeasureString(strks, headerFont)
         Py = rowHeight / 2 - szt.Height / 2
         e.Graphics.DrawString(strks, headerFont, Brushes.Black, sx, sy + Py)
@@ -676,7 +676,7 @@ Public Class MainForm
 
         For i = 0 To 30
             Dim ix As Integer = i + topRow
-            If ix < _taskSlots.Length + 1 Then
+            If ix < _rows.Length + 1 Then
                 If ix Mod 2 = 0 Then
 
                     Dim b4 As New SolidBrush(System.Drawing.Color.FromArgb(20, 0, 0, 0))
@@ -692,7 +692,7 @@ Public Class MainForm
         sy = 0
         For i = 0 To 30
             Dim b4b As Integer = i + topRow
-            If b4b >= 0 And b4b <= _taskSlots.Length - 1 Then
+            If b4b >= 0 And b4b <= _rows.Length - 1 Then
                 Dim b4 As New SolidBrush(System.Drawing.Color.FromArgb(30, 0, 255, 0))
                 Dim b5 As New SolidBrush(System.Drawing.Color.FromArgb(50, 50, 255, 0))
 
@@ -727,10 +727,10 @@ Public Class MainForm
 
                 sx = 0 + xu
                 sy = i * rowHeight + rowHeight
-                ' A slot with _isDone set is a folder row pointing at _fileRecords(_endIndex).
-                ' Otherwise it is a file row pointing at _itemRecords(_startIndex).
-                If _taskSlots(b4b)._isDone Then
-                    Dim m As Integer = _taskSlots(b4b)._endIndex
+                ' A slot with _isFolder set is a folder row pointing at _folderRecords(_folderIndex).
+                ' Otherwise it is a file row pointing at _fileRecords(_fileIndex).
+                If _rows(b4b)._isFolder Then
+                    Dim m As Integer = _rows(b4b)._folderIndex
                     '---------------------フォルダならアイコンを読み込む
                     e.Graphics.DrawImage(ResourceHolder.LocalizedStrings.FolderIcon, sx, sy, rowHeight, rowHeight)
 
@@ -738,24 +738,24 @@ Public Class MainForm
 
                     Select Case nameMode
                         Case 0
-                            strks = "\" & _fileRecords(m)._folderPath
-                            ' A negative _ratio means the shared list font is used. Otherwise
-                            ' _ratio is that entry's own font size, and the text is centred in the
+                            strks = "\" & _folderRecords(m)._name
+                            ' A negative _fontSize means the shared list font is used. Otherwise
+                            ' _fontSize is that entry's own font size, and the text is centred in the
                             ' row.
-                            If _fileRecords(m)._ratio < 0 Then
+                            If _folderRecords(m)._fontSize < 0 Then
                                 e.Graphics.DrawString(strks, listFont, Brushes.Black, sx, sy)
                             Else
-                                Dim lt As New System.Drawing.Font(System.Windows.Forms.Control.DefaultFont.Name, _fileRecords(m)._ratio)
+                                Dim lt As New System.Drawing.Font(System.Windows.Forms.Control.DefaultFont.Name, _folderRecords(m)._fontSize)
 
                                 szt = e.Graphics.MeasureString(strks, lt)
                                 Py = rowHeight / 2 - szt.Height / 2
                                 e.Graphics.DrawString(strks, lt, Brushes.Black, sx, sy + Py)
                             End If
                         Case 1
-                            strks = "\" & _fileRecords(m)._displayName
+                            strks = "\" & _folderRecords(m)._middleCutName
                             e.Graphics.DrawString(strks, listFont, Brushes.Black, sx, sy)
                         Case 2
-                            strks = "\" & _fileRecords(m)._extension
+                            strks = "\" & _folderRecords(m)._frontName
                             e.Graphics.DrawString(strks, listFont, Brushes.Black, sx, sy)
                     End Select
                     ' The columns sit at fixed multiples of the row height: created at 13,
@@ -763,9 +763,9 @@ Public Class MainForm
                     ' The mouse handlers read createdColumnX and modifiedColumnX as column
                     ' borders.
                     sx = rowHeight * 13 + xu
-                    strks = "作成 " & _fileRecords(m)._reserved
+                    strks = "作成 " & _folderRecords(m)._createdText
                     lb6 = lb
-                    If _fileRecords(m)._isSelected Then
+                    If _folderRecords(m)._createdChanged Then
                         lb6 = lb2
                         Dim sza As SizeF = e.Graphics.MeasureString(strks, listFont)
                         e.Graphics.FillRectangle(b4, sx, sy, sza.Width, sza.Height)
@@ -775,9 +775,9 @@ Public Class MainForm
                     createdColumnX = sx
 
                     sx = rowHeight * 25 + xu
-                    strks = "更新 " & _fileRecords(m)._comment
+                    strks = "更新 " & _folderRecords(m)._modifiedText
                     lb6 = lb
-                    If _fileRecords(m)._isReadOnly Then
+                    If _folderRecords(m)._modifiedChanged Then
                         lb6 = lb2
                         Dim szb As SizeF = e.Graphics.MeasureString(strks, listFont)
                         e.Graphics.FillRectangle(b4, sx, sy, szb.Width, szb.Height)
@@ -788,9 +788,9 @@ Public Class MainForm
                         If editMode = 1 Then
                             sx = rowHeight * 1 + xu
 
-                            Dim kkkf As String = _fileRecords(m)._fileName
-                            Dim la1 As Integer = Len(_fileRecords(1)._fileName)
-                            Dim la2 As Integer = Len(_fileRecords(1)._folderPath)
+                            Dim kkkf As String = _folderRecords(m)._path
+                            Dim la1 As Integer = Len(_folderRecords(1)._path)
+                            Dim la2 As Integer = Len(_folderRecords(1)._name)
                             ' Mid starts at la1 − la2 and runs to the end of the name. With
                             ' lengths of 14 and 6, the text from character 8 onward follows the
                             ' "～".
@@ -808,11 +808,11 @@ Public Class MainForm
                         End If
                     End If
                 Else
-                    Dim m As Integer = _taskSlots(b4b)._startIndex
+                    Dim m As Integer = _rows(b4b)._fileIndex
                     Dim Ico_bai = 1
 
 
-                    Dim fls As String = _itemRecords(m)._subPath
+                    Dim fls As String = _fileRecords(m)._extension
                     If fls <> "" Then
                         Select Case fls.ToLower
                             ' Image-like types are drawn at full row size, .txt one pixel larger,
@@ -826,32 +826,32 @@ Public Class MainForm
                     End If
                     sx = rowHeight * 1 + xu
                     sy = i * rowHeight + rowHeight
-                    e.Graphics.DrawImage(_itemRecords(m)._icon, sx, sy, rowHeight - Ico_bai, rowHeight - Ico_bai)
+                    e.Graphics.DrawImage(_fileRecords(m)._icon, sx, sy, rowHeight - Ico_bai, rowHeight - Ico_bai)
 
                     sx = rowHeight * 1 * 2 + xu
 
                     Select Case nameMode
                         Case 0
-                            strks = _itemRecords(m)._sourcePath
-                            If _itemRecords(m)._scale < 0 Then
+                            strks = _fileRecords(m)._name
+                            If _fileRecords(m)._fontSize < 0 Then
                                 e.Graphics.DrawString(strks, listFont, Brushes.Black, sx, sy)
                             Else
-                                Dim lt As New System.Drawing.Font(System.Windows.Forms.Control.DefaultFont.Name, _itemRecords(m)._scale)
+                                Dim lt As New System.Drawing.Font(System.Windows.Forms.Control.DefaultFont.Name, _fileRecords(m)._fontSize)
                                 szt = e.Graphics.MeasureString(strks, lt)
                                 Py = rowHeight / 2 - szt.Height / 2
                                 e.Graphics.DrawString(strks, lt, Brushes.Black, sx, sy + Py)
                             End If
                         Case 1
-                            strks = _itemRecords(m)._tooltip
+                            strks = _fileRecords(m)._middleCutName
                             e.Graphics.DrawString(strks, listFont, Brushes.Black, sx, sy)
                         Case 2
-                            strks = _itemRecords(m)._description
+                            strks = _fileRecords(m)._frontName
                             e.Graphics.DrawString(strks, listFont, Brushes.Black, sx, sy)
                     End Select
                     sx = rowHeight * 13 + xu
-                    strks = "作成 " & _itemRecords(m)._spare
+                    strks = "作成 " & _fileRecords(m)._createdText
                     lb6 = lb
-                    If _itemRecords(m)._isMarked = True Then
+                    If _fileRecords(m)._createdChanged = True Then
                         lb6 = lb2
                         Dim sza As SizeF = e.Graphics.MeasureString(strks, listFont)
                         e.Graphics.FillRectangle(b4, sx, sy, sza.Width, sza.Height)
@@ -860,9 +860,9 @@ Public Class MainForm
                     createdColumnX = sx
 
                     sx = rowHeight * 25 + xu
-                    strks = "更新 " & _itemRecords(m)._note
+                    strks = "更新 " & _fileRecords(m)._modifiedText
                     lb6 = lb
-                    If _itemRecords(m)._isHidden = True Then
+                    If _fileRecords(m)._modifiedChanged = True Then
                         lb6 = lb2
                         Dim szb As SizeF = e.Graphics.MeasureString(strks, listFont)
                         e.Graphics.FillRectangle(b4, sx, sy, szb.Width, szb.Height)
@@ -872,7 +872,7 @@ Public Class MainForm
                     If b4b = selectedRow Then
                         If editMode = 1 Then
                             sx = rowHeight * 2 + xu
-                            Dim kkkf As String = _itemRecords(m)._sourcePath
+                            Dim kkkf As String = _fileRecords(m)._name
                             Dim szk As SizeF = e.Graphics.MeasureString(kkkf, listFont)
                             e.Graphics.FillRectangle(Brushes.White, sx, sy + 1, szk.Width + rowHeight, szk.Height - 2)
                             e.Graphics.DrawString(kkkf, listFont, Brushes.Black, sx, sy)
@@ -897,7 +897,7 @@ Public Class MainForm
     Private Sub sub_theis()
 
         currentDate = Now
-        If selectedRow < 0 Or _taskSlots.Length - 1 < selectedRow Then Exit Sub
+        If selectedRow < 0 Or _rows.Length - 1 < selectedRow Then Exit Sub
         suppressEvents = True
 
 
@@ -906,22 +906,22 @@ Public Class MainForm
 
         Dim d As Integer
         Dim y As String
-        With _taskSlots(selectedRow)
+        With _rows(selectedRow)
             If editMode = 2 Then
-                If _taskSlots(selectedRow)._isDone Then
-                    d = _taskSlots(selectedRow)._endIndex
-                    t = _fileRecords(d)._createdAt
+                If _rows(selectedRow)._isFolder Then
+                    d = _rows(selectedRow)._folderIndex
+                    t = _folderRecords(d)._createdAt
                 Else
-                    d = _taskSlots(selectedRow)._startIndex
-                    t = _itemRecords(d)._createdDate
+                    d = _rows(selectedRow)._fileIndex
+                    t = _fileRecords(d)._createdDate
                 End If
             ElseIf editMode = 3 Then
-                If _taskSlots(selectedRow)._isDone Then
-                    d = _taskSlots(selectedRow)._endIndex
-                    t = _fileRecords(d)._modifiedAt
+                If _rows(selectedRow)._isFolder Then
+                    d = _rows(selectedRow)._folderIndex
+                    t = _folderRecords(d)._modifiedAt
                 Else
-                    d = _taskSlots(selectedRow)._startIndex
-                    t = _itemRecords(d)._modifiedDate
+                    d = _rows(selectedRow)._fileIndex
+                    t = _fileRecords(d)._modifiedDate
                 End If
             End If
         End With
@@ -1145,12 +1145,12 @@ Public Class MainForm
         If FileList.Focused = False Then Exit Sub
         DateEditPanel.Visible = False
         If e.Delta < 0 Then
-            If topRow < _taskSlots.Length - 5 Then topRow = topRow + 1
-            If _taskSlots.Length < 5 Then topRow = 0
+            If topRow < _rows.Length - 5 Then topRow = topRow + 1
+            If _rows.Length < 5 Then topRow = 0
         Else
             If topRow >= 1 Then topRow = topRow - 1
         End If
-        If _taskSlots.Length < 5 Then topRow = 0
+        If _rows.Length < 5 Then topRow = 0
         FileScrollBar.Value = topRow
         FileList.Refresh()
     End Sub
@@ -1308,36 +1308,36 @@ Public Class MainForm
         End If
 
 
-        ' Only modes 2 (created) and 3 (modified) write back. The changed flags are _isSelected
-        ' and _isReadOnly on folder records, and _isMarked and _isHidden on file records. Paint
+        ' Only modes 2 (created) and 3 (modified) write back. The changed flags are _createdChanged
+        ' and _modifiedChanged, on folder and file records alike. Paint
         ' and the undo menu read these same flags.
         Dim d As Integer
-        With _taskSlots(selectedRow)
+        With _rows(selectedRow)
             If editMode = 2 Then
-                If _taskSlots(selectedRow)._isDone Then
-                    d = _taskSlots(selectedRow)._endIndex
-                    _fileRecords(d)._createdAt = tz2
-                    _fileRecords(d)._reserved = _worker.FormatDate(tz2)
-                    _fileRecords(d)._isSelected = syes
+                If _rows(selectedRow)._isFolder Then
+                    d = _rows(selectedRow)._folderIndex
+                    _folderRecords(d)._createdAt = tz2
+                    _folderRecords(d)._createdText = _worker.FormatDate(tz2)
+                    _folderRecords(d)._createdChanged = syes
                 Else
-                    d = _taskSlots(selectedRow)._startIndex
-                    _itemRecords(d)._createdDate = tz2
-                    _itemRecords(d)._spare = _worker.FormatDate(tz2)
-                    _itemRecords(d)._isMarked = syes
+                    d = _rows(selectedRow)._fileIndex
+                    _fileRecords(d)._createdDate = tz2
+                    _fileRecords(d)._createdText = _worker.FormatDate(tz2)
+                    _fileRecords(d)._createdChanged = syes
                 End If
 
 
             ElseIf editMode = 3 Then
-                If _taskSlots(selectedRow)._isDone Then
-                    d = _taskSlots(selectedRow)._endIndex
-                    _fileRecords(d)._modifiedAt = tz2
-                    _fileRecords(d)._comment = _worker.FormatDate(tz2)
-                    _fileRecords(d)._isReadOnly = syes
+                If _rows(selectedRow)._isFolder Then
+                    d = _rows(selectedRow)._folderIndex
+                    _folderRecords(d)._modifiedAt = tz2
+                    _folderRecords(d)._modifiedText = _worker.FormatDate(tz2)
+                    _folderRecords(d)._modifiedChanged = syes
                 Else
-                    d = _taskSlots(selectedRow)._startIndex
-                    _itemRecords(d)._modifiedDate = tz2
-                    _itemRecords(d)._note = _worker.FormatDate(tz2)
-                    _itemRecords(d)._isHidden = syes
+                    d = _rows(selectedRow)._fileIndex
+                    _fileRecords(d)._modifiedDate = tz2
+                    _fileRecords(d)._modifiedText = _worker.FormatDate(tz2)
+                    _fileRecords(d)._modifiedChanged = syes
                 End If
             End If
         End With
@@ -1438,7 +1438,7 @@ Public Class MainForm
 
     Private Sub VScrollBar1_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles FileScrollBar.Scroll
         topRow = FileScrollBar.Value
-        If _taskSlots.Length <= 2 Then topRow = 0
+        If _rows.Length <= 2 Then topRow = 0
         DateEditPanel.Visible = False
         FileList.Refresh()
     End Sub
@@ -1452,7 +1452,7 @@ Public Class MainForm
         Dim targetRow As Integer = topRow
         DateEditPanel.Visible = False
         For i = topRow - 1 To 0 Step -1
-            If _taskSlots(i)._isDone Then
+            If _rows(i)._isFolder Then
                 targetRow = i
                 i = -1000
             End If
@@ -1478,8 +1478,8 @@ Public Class MainForm
         Dim targetRow As Integer = topRow
         Dim lastFileRow As Integer = topRow
         DateEditPanel.Visible = False
-        For i = topRow + 1 To _taskSlots.Length - 1
-            If _taskSlots(i)._isDone Then
+        For i = topRow + 1 To _rows.Length - 1
+            If _rows(i)._isFolder Then
                 targetRow = i
                 i = 100000
             Else
@@ -1585,14 +1585,14 @@ sinpai:
 
         Dim en4z As String = ""
         Dim en5z As Integer = 0
-        With _taskSlots(markerStart)
-            If ._isDone Then
-                en5z = ._endIndex
-                en4z = "\" & _fileRecords(en5z)._extension
+        With _rows(markerStart)
+            If ._isFolder Then
+                en5z = ._folderIndex
+                en4z = "\" & _folderRecords(en5z)._frontName
 
             Else
-                en5z = ._startIndex
-                en4z = _itemRecords(en5z)._description
+                en5z = ._fileIndex
+                en4z = _fileRecords(en5z)._frontName
 
             End If
 
@@ -1601,14 +1601,14 @@ sinpai:
         Dim en3z = Microsoft.VisualBasic.Right("____" & markerStart, 5)
         Me.MarkerStartMenuItem.Text = "マーカー始点" & en3z & "(" & en4z & ")"
 
-        With _taskSlots(markerEnd)
-            If ._isDone Then
-                en5z = ._endIndex
-                en4z = "\" & _fileRecords(en5z)._extension
+        With _rows(markerEnd)
+            If ._isFolder Then
+                en5z = ._folderIndex
+                en4z = "\" & _folderRecords(en5z)._frontName
 
             Else
-                en5z = ._startIndex
-                en4z = _itemRecords(en5z)._description
+                en5z = ._fileIndex
+                en4z = _fileRecords(en5z)._frontName
 
             End If
 
@@ -1631,31 +1631,31 @@ sinpai:
         Me.CreatedClockMenuItem.Enabled = False
 
         Dim en2z As Integer
-        If 0 <= selectedRow And selectedRow <= _taskSlots.Length - 1 Then
-            If _taskSlots(selectedRow)._isDone = True Then
-                en2z = _taskSlots(selectedRow)._endIndex
-                With _fileRecords(en2z)
-                    en3z = ._extension
+        If 0 <= selectedRow And selectedRow <= _rows.Length - 1 Then
+            If _rows(selectedRow)._isFolder = True Then
+                en2z = _rows(selectedRow)._folderIndex
+                With _folderRecords(en2z)
+                    en3z = ._frontName
 
                     Me.ModifiedClockMenuItem.Enabled = True
                     Me.CreatedClockMenuItem.Enabled = True
                     ' Undo is offered only for a changed date whose path still exists on disk.
-                    If IO.Directory.Exists(._fileName) = True Then
+                    If IO.Directory.Exists(._path) = True Then
 
-                        If ._isReadOnly = True Then Me.UndoModifiedMenuItem.Enabled = True
-                        If ._isSelected = True Then Me.UndoCreatedMenuItem.Enabled = True
+                        If ._modifiedChanged = True Then Me.UndoModifiedMenuItem.Enabled = True
+                        If ._createdChanged = True Then Me.UndoCreatedMenuItem.Enabled = True
                     End If
                 End With
 
             Else
-                en2z = _taskSlots(selectedRow)._startIndex
-                With _itemRecords(en2z)
-                    en3z = ._description
+                en2z = _rows(selectedRow)._fileIndex
+                With _fileRecords(en2z)
+                    en3z = ._frontName
                     Me.ModifiedClockMenuItem.Enabled = True
                     Me.CreatedClockMenuItem.Enabled = True
-                    If IO.File.Exists(._title) Then
-                        If ._isHidden = True Then Me.UndoModifiedMenuItem.Enabled = True
-                        If ._isMarked = True Then Me.UndoCreatedMenuItem.Enabled = True
+                    If IO.File.Exists(._path) Then
+                        If ._modifiedChanged = True Then Me.UndoModifiedMenuItem.Enabled = True
+                        If ._createdChanged = True Then Me.UndoCreatedMenuItem.Enabled = True
                     End If
                 End With
             End If
@@ -1694,31 +1694,31 @@ sinpai:
     End Sub
 
     ''' <summary>
-    ''' The record is reset from ._accessedAt before SetFolderTime receives its index; file rows
-    ''' use ._accessedDate and SetFileTime in the same way.
+    ''' The record is reset from ._originalCreatedAt before SetFolderTime receives its index; file rows
+    ''' use ._originalCreatedDate and SetFileTime in the same way.
     ''' </summary>
     Private Sub 作成日時を元に戻すToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UndoCreatedMenuItem.Click
 
         Dim en3 As Integer
-        With _taskSlots(selectedRow)
-            If ._isDone Then
-                en3 = ._endIndex
-                With _fileRecords(en3)
-                    ._createdAt = ._accessedAt
+        With _rows(selectedRow)
+            If ._isFolder Then
+                en3 = ._folderIndex
+                With _folderRecords(en3)
+                    ._createdAt = ._originalCreatedAt
 
                     _worker.SetFolderTime(en3, writeModified:=False)
-                    ._isSelected = False
-                    ._reserved = _worker.FormatDate(._createdAt)
+                    ._createdChanged = False
+                    ._createdText = _worker.FormatDate(._createdAt)
                 End With
 
             Else
-                en3 = ._startIndex
-                With _itemRecords(en3)
-                    ._createdDate = ._accessedDate
+                en3 = ._fileIndex
+                With _fileRecords(en3)
+                    ._createdDate = ._originalCreatedDate
 
                     _worker.SetFileTime(en3, writeModified:=False)
-                    ._isMarked = False
-                    ._spare = _worker.FormatDate(._createdDate)
+                    ._createdChanged = False
+                    ._createdText = _worker.FormatDate(._createdDate)
 
                 End With
             End If
@@ -1727,30 +1727,30 @@ sinpai:
     End Sub
     ''' <summary>
     ''' The modified date is restored from ._originalModifiedAt for folder rows and from
-    ''' ._originalDate for file rows.
+    ''' ._originalModifiedDate for file rows.
     ''' </summary>
     Private Sub ページの更新日時を元に戻す_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UndoModifiedMenuItem.Click
 
         Dim en3 As Integer
 
 
-        With _taskSlots(selectedRow)
-            If ._isDone Then
-                en3 = ._endIndex
-                With _fileRecords(en3)
+        With _rows(selectedRow)
+            If ._isFolder Then
+                en3 = ._folderIndex
+                With _folderRecords(en3)
                     ._modifiedAt = ._originalModifiedAt
                     _worker.SetFolderTime(en3, writeCreated:=False)
-                    ._isReadOnly = False
-                    ._comment = _worker.FormatDate(._modifiedAt)
+                    ._modifiedChanged = False
+                    ._modifiedText = _worker.FormatDate(._modifiedAt)
                 End With
 
             Else
-                en3 = ._startIndex
-                With _itemRecords(en3)
-                    ._modifiedDate = ._originalDate
+                en3 = ._fileIndex
+                With _fileRecords(en3)
+                    ._modifiedDate = ._originalModifiedDate
                     _worker.SetFileTime(en3, writeCreated:=False)
-                    ._isHidden = False
-                    ._note = _worker.FormatDate(._modifiedDate)
+                    ._modifiedChanged = False
+                    ._modifiedText = _worker.FormatDate(._modifiedDate)
                 End With
 
             End If
@@ -1807,13 +1807,13 @@ sinpai:
     Private Sub C作成日時をコピーToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyCreatedMenuItem.Click
         Dim en3 As Integer
 
-        With _taskSlots(selectedRow)
-            If ._isDone Then
-                en3 = ._endIndex
-                copiedCreated = _fileRecords(en3)._createdAt
+        With _rows(selectedRow)
+            If ._isFolder Then
+                en3 = ._folderIndex
+                copiedCreated = _folderRecords(en3)._createdAt
             Else
-                en3 = ._startIndex
-                copiedCreated = _itemRecords(en3)._createdDate
+                en3 = ._fileIndex
+                copiedCreated = _fileRecords(en3)._createdDate
 
             End If
         End With
@@ -1830,20 +1830,20 @@ sinpai:
     ''' </summary>
     Private Sub C作成日時を貼り付けToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PasteCreatedMenuItem.Click
         Dim en3 As Integer
-        With _taskSlots(selectedRow)
-            If ._isDone Then
-                en3 = ._endIndex
-                With _fileRecords(en3)
+        With _rows(selectedRow)
+            If ._isFolder Then
+                en3 = ._folderIndex
+                With _folderRecords(en3)
                     ._createdAt = copiedCreated
-                    ._reserved = _worker.FormatDate(copiedCreated)
-                    ._isSelected = True
+                    ._createdText = _worker.FormatDate(copiedCreated)
+                    ._createdChanged = True
                 End With
             Else
-                en3 = ._startIndex
-                With _itemRecords(en3)
+                en3 = ._fileIndex
+                With _fileRecords(en3)
                     ._createdDate = copiedCreated
-                    ._spare = _worker.FormatDate(copiedCreated)
-                    ._isMarked = True
+                    ._createdText = _worker.FormatDate(copiedCreated)
+                    ._createdChanged = True
                 End With
             End If
 
@@ -1854,13 +1854,13 @@ sinpai:
 
     Private Sub C更新日時をコピーToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyModifiedMenuItem.Click
         Dim en3 As Integer
-        With _taskSlots(selectedRow)
-            If ._isDone Then
-                en3 = ._endIndex
-                copiedModified = _fileRecords(en3)._modifiedAt
+        With _rows(selectedRow)
+            If ._isFolder Then
+                en3 = ._folderIndex
+                copiedModified = _folderRecords(en3)._modifiedAt
             Else
-                en3 = ._startIndex
-                copiedModified = _itemRecords(en3)._modifiedDate
+                en3 = ._fileIndex
+                copiedModified = _fileRecords(en3)._modifiedDate
             End If
         End With
         If _isPaused Then
@@ -1870,22 +1870,22 @@ sinpai:
     End Sub
     Private Sub 更新日時を貼り付けToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PasteModifiedMenuItem.Click
         Dim en3 As Integer
-        With _taskSlots(selectedRow)
+        With _rows(selectedRow)
 
-            If ._isDone Then
-                en3 = ._endIndex
-                With _fileRecords(en3)
+            If ._isFolder Then
+                en3 = ._folderIndex
+                With _folderRecords(en3)
                     ._modifiedAt = copiedModified
-                    ._comment = _worker.FormatDate(copiedModified)
-                    ._isReadOnly = True
+                    ._modifiedText = _worker.FormatDate(copiedModified)
+                    ._modifiedChanged = True
                 End With
 
             Else
-                en3 = ._startIndex
-                With _itemRecords(en3)
+                en3 = ._fileIndex
+                With _fileRecords(en3)
                     ._modifiedDate = copiedModified
-                    ._note = _worker.FormatDate(copiedModified)
-                    ._isHidden = True
+                    ._modifiedText = _worker.FormatDate(copiedModified)
+                    ._modifiedChanged = True
                 End With
 
             End If
@@ -1916,22 +1916,22 @@ sinpai:
 
             Dim bflg As Boolean = False
             Dim en3, en5 As Integer
-            With _taskSlots(i)
-                bflg = ._isDone
-                en3 = ._endIndex
-                en5 = ._startIndex
+            With _rows(i)
+                bflg = ._isFolder
+                en3 = ._folderIndex
+                en5 = ._fileIndex
             End With
             If bflg Then
-                With _fileRecords(en3)
+                With _folderRecords(en3)
                     ._createdAt = copiedCreated
-                    ._reserved = _worker.FormatDate(copiedCreated)
-                    ._isSelected = True
+                    ._createdText = _worker.FormatDate(copiedCreated)
+                    ._createdChanged = True
                 End With
             Else
-                With _itemRecords(en5)
+                With _fileRecords(en5)
                     ._createdDate = copiedCreated
-                    ._spare = _worker.FormatDate(copiedCreated)
-                    ._isMarked = True
+                    ._createdText = _worker.FormatDate(copiedCreated)
+                    ._createdChanged = True
                 End With
             End If
         Next
@@ -1946,22 +1946,22 @@ sinpai:
 
             Dim bflg As Boolean = False
             Dim en3, en5 As Integer
-            With _taskSlots(i)
-                bflg = ._isDone
-                en3 = ._endIndex
-                en5 = ._startIndex
+            With _rows(i)
+                bflg = ._isFolder
+                en3 = ._folderIndex
+                en5 = ._fileIndex
             End With
             If bflg Then
-                With _fileRecords(en3)
+                With _folderRecords(en3)
                     ._modifiedAt = copiedModified
-                    ._comment = _worker.FormatDate(copiedModified)
-                    ._isReadOnly = True
+                    ._modifiedText = _worker.FormatDate(copiedModified)
+                    ._modifiedChanged = True
                 End With
             Else
-                With _itemRecords(en5)
+                With _fileRecords(en5)
                     ._modifiedDate = copiedModified
-                    ._note = _worker.FormatDate(copiedModified)
-                    ._isHidden = True
+                    ._modifiedText = _worker.FormatDate(copiedModified)
+                    ._modifiedChanged = True
                 End With
             End If
 
@@ -1978,24 +1978,24 @@ sinpai:
 
             Dim bflg As Boolean = False
             Dim en3, en5 As Integer
-            With _taskSlots(i)
-                bflg = ._isDone
-                en3 = ._endIndex
-                en5 = ._startIndex
+            With _rows(i)
+                bflg = ._isFolder
+                en3 = ._folderIndex
+                en5 = ._fileIndex
             End With
             If bflg Then
-                With _fileRecords(en3)
-                    ._createdAt = ._accessedAt
+                With _folderRecords(en3)
+                    ._createdAt = ._originalCreatedAt
                     _worker.SetFolderTime(en3, writeModified:=False)
-                    ._isSelected = False
-                    ._reserved = _worker.FormatDate(._createdAt)
+                    ._createdChanged = False
+                    ._createdText = _worker.FormatDate(._createdAt)
                 End With
             Else
-                With _itemRecords(en5)
-                    ._createdDate = ._accessedDate
+                With _fileRecords(en5)
+                    ._createdDate = ._originalCreatedDate
                     _worker.SetFileTime(en5, writeModified:=False)
-                    ._isMarked = False
-                    ._spare = _worker.FormatDate(._createdDate)
+                    ._createdChanged = False
+                    ._createdText = _worker.FormatDate(._createdDate)
                 End With
             End If
 
@@ -2009,26 +2009,26 @@ sinpai:
 
             Dim bflg As Boolean = False
             Dim en3, en5 As Integer
-            With _taskSlots(i)
-                bflg = ._isDone
-                en3 = ._endIndex
-                en5 = ._startIndex
+            With _rows(i)
+                bflg = ._isFolder
+                en3 = ._folderIndex
+                en5 = ._fileIndex
             End With
             If bflg Then
-                With _fileRecords(en3)
+                With _folderRecords(en3)
                     ._modifiedAt = ._originalModifiedAt
 
                     _worker.SetFolderTime(en3, writeCreated:=False)
-                    ._isReadOnly = False
-                    ._comment = _worker.FormatDate(._modifiedAt)
+                    ._modifiedChanged = False
+                    ._modifiedText = _worker.FormatDate(._modifiedAt)
                 End With
 
             Else
-                With _itemRecords(en5)
-                    ._modifiedDate = ._originalDate
+                With _fileRecords(en5)
+                    ._modifiedDate = ._originalModifiedDate
                     _worker.SetFileTime(en5, writeCreated:=False)
-                    ._isHidden = False
-                    ._note = _worker.FormatDate(._modifiedDate)
+                    ._modifiedChanged = False
+                    ._modifiedText = _worker.FormatDate(._modifiedDate)
                 End With
 
             End If
@@ -2045,13 +2045,13 @@ sinpai:
     ''' </summary>
     Private Sub 選択ファイルのあるフォルダ内をマーカーにセットToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetMarkerFromFolderMenuItem.Click
         Dim en3 As Integer
-        With _taskSlots(selectedRow)
-            If ._isDone Then
-                en3 = ._endIndex
+        With _rows(selectedRow)
+            If ._isFolder Then
+                en3 = ._folderIndex
                 Dim rsp = selectedRow + 1
 
-                For i = rsp To _taskSlots.Length - 1
-                    If _taskSlots(i)._isDone = True Then
+                For i = rsp To _rows.Length - 1
+                    If _rows(i)._isFolder = True Then
 
                         If i = selectedRow + 1 Then
                             Exit Sub
@@ -2064,22 +2064,22 @@ sinpai:
                     End If
                 Next
             Else
-                en3 = ._startIndex
+                en3 = ._fileIndex
                 Dim s = -1
                 Dim t = -1
                 For i = selectedRow - 1 To 0 Step -1
-                    If _taskSlots(i)._isDone Then
+                    If _rows(i)._isFolder Then
                         s = i
                         i = -1
                     End If
                 Next
-                For i = selectedRow To _taskSlots.Length - 1
-                    If _taskSlots(i)._isDone Then
+                For i = selectedRow To _rows.Length - 1
+                    If _rows(i)._isFolder Then
                         t = i - 1
                         i = 100000
                     End If
                 Next
-                If s <> -1 And t = -1 Then t = _taskSlots.Length - 1
+                If s <> -1 And t = -1 Then t = _rows.Length - 1
 
                 markerStart = s
                 markerEnd = t
@@ -2091,7 +2091,7 @@ sinpai:
     End Sub
     Private Sub 選択ページを非読み込み全体に_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MarkAllMenuItem.Click
         markerStart = 0
-        markerEnd = _taskSlots.Length - 1
+        markerEnd = _rows.Length - 1
 
         FileList.Refresh()
     End Sub

@@ -27,9 +27,9 @@ Namespace App.DateStamp
         ' ファイル フォルダの検索開始
         Public Sub Run(ByVal f_path As String)
             ' Both arrays are used from index 1, and index 0 stays an empty placeholder; search1
-            ' puts the root in _fileRecords(1).
+            ' puts the root in _folderRecords(1).
+            ReDim AppState._folderRecords(1)
             ReDim AppState._fileRecords(1)
-            ReDim AppState._itemRecords(1)
             AppState._progressMax = 0
 
             ' Pause between stages is twice _progressValue in milliseconds; 50 gives 100 ms.
@@ -71,7 +71,7 @@ Namespace App.DateStamp
             AppState._standbyStatus = "フォルダ検索中"
             AppState._statusMessage = ""
 
-            AppState._fileRecords(1)._fileName = folder_name
+            AppState._folderRecords(1)._path = folder_name
             Dim fp As Integer = Path_count(folder_name)
 
             nf_fd_count = 1
@@ -85,7 +85,7 @@ Namespace App.DateStamp
             Dim file_count_sub As Integer = 0
             Dim ii As Integer
 
-            ' Breadth-first walk using _fileRecords itself as the queue. n1 moves forward while
+            ' Breadth-first walk using _folderRecords itself as the queue. n1 moves forward while
             ' each folder's subfolders are appended at the end, and the loop stops once n1 passes
             ' nf_fd_count.
             Do
@@ -127,13 +127,13 @@ Namespace App.DateStamp
 
                 nf_fd_count = nf_fd_count + file_count_sub
 
-                ReDim Preserve AppState._fileRecords(nf_fd_count)
+                ReDim Preserve AppState._folderRecords(nf_fd_count)
 
                 For ii = 0 To file_count_sub - 1
 
                     ' New subfolders go right after the current end. Example: with nf_fd_count at
                     ' 3 and two subfolders, they land at 4 and 5 and the count becomes 5.
-                    AppState._fileRecords(st_b1 + ii + 1)._fileName = file_add(ii)
+                    AppState._folderRecords(st_b1 + ii + 1)._path = file_add(ii)
                     AppState._statusMessage = "+" & nf_fd_count & "  " & file_add(ii)
                     AppState._unusedText = "+" & nf_fd_count
                     AppState._selectedPath = "+" & nf_fd_count
@@ -151,7 +151,7 @@ nw1:
                 If n1 > nf_fd_count Then
                     Exit Do
                 Else
-                    folder_name_old = AppState._fileRecords(n1)._fileName
+                    folder_name_old = AppState._folderRecords(n1)._path
                 End If
 
             Loop
@@ -190,11 +190,11 @@ nw1:
             Dim n7 As String
             Dim file_ex As String
 
-            ' Files are appended folder by folder in _fileRecords order, so each folder's files
+            ' Files are appended folder by folder in _folderRecords order, so each folder's files
             ' form one consecutive run.
-            For n1 = 1 To AppState._fileRecords.Length - 1
+            For n1 = 1 To AppState._folderRecords.Length - 1
 
-                folder_name = AppState._fileRecords(n1)._fileName
+                folder_name = AppState._folderRecords(n1)._path
 
                 folder_name2 = System.Environment.GetFolderPath _
     (System.Environment.SpecialFolder.MyDocuments) & "\My Music"
@@ -225,7 +225,7 @@ nw1:
                 ' nk is the file count before this folder, so the array grows by exactly this
                 ' folder's files. nf_fi_count is raised before use, so the first file lands at
                 ' index 1.
-                ReDim Preserve AppState._itemRecords(nk + file_add.Length)
+                ReDim Preserve AppState._fileRecords(nk + file_add.Length)
 
                 For ss = 0 To file_add.Length - 1
 
@@ -235,13 +235,13 @@ nw1:
 
                     nf_fi_count = nf_fi_count + 1
 
-                    With AppState._itemRecords(nf_fi_count)
-                        ._title = n7
-                        ._rowIndex = n1
+                    With AppState._fileRecords(nf_fi_count)
+                        ._path = n7
+                        ._folderIndex = n1
                         ' Folder depth plus one, which fi_fd_section_get must already have stored.
-                        ._iconIndex = AppState._fileRecords(n1)._attributes + 1
-                        ._subPath = System.IO.Path.GetExtension(n7)
-                        ._sourcePath = System.IO.Path.GetFileName(n7)
+                        ._depth = AppState._folderRecords(n1)._depth + 1
+                        ._extension = System.IO.Path.GetExtension(n7)
+                        ._name = System.IO.Path.GetFileName(n7)
 
                         ' Files whose associated icon cannot be read get a blank 32 by 32 bitmap.
                         Try
@@ -277,12 +277,12 @@ NE1:
         ' 各Fd の階層を求める
         Private Sub fi_fd_section_get()
             Dim n1 As Integer
-            For n1 = 1 To AppState._fileRecords.Length - 1
-                With AppState._fileRecords(n1)
+            For n1 = 1 To AppState._folderRecords.Length - 1
+                With AppState._folderRecords(n1)
                     ' Depth and last path segment; search2 reads the depth, so this runs before
                     ' it.
-                    ._attributes = Path_count(._fileName)   ' 階層
-                    ._folderPath = System.IO.Path.GetFileName(._fileName)
+                    ._depth = Path_count(._path)   ' 階層
+                    ._name = System.IO.Path.GetFileName(._path)
                 End With
             Next
         End Sub
@@ -321,7 +321,7 @@ NE1:
 
         ' フォルダの並べ替え
         Public Sub SortFolders()
-            Dim sort_work As AppState.FileRecord
+            Dim sort_work As AppState.FolderRecord
             Dim n1 As Integer
             Dim n_min As Integer
             Dim path1 As String
@@ -332,19 +332,19 @@ NE1:
             ' smallest later path, so every folder comes right before its subfolders. The root is a
             ' prefix of every other path, so it stays at index 1.
             For n1 = 1 To nf_fd_count - 1
-                path1 = AppState._fileRecords(n1)._fileName
+                path1 = AppState._folderRecords(n1)._path
                 n_min = 0
                 For n2 = n1 + 1 To nf_fd_count
-                    path2 = AppState._fileRecords(n2)._fileName
+                    path2 = AppState._folderRecords(n2)._path
                     If path1.ToLower() > path2.ToLower() Then
                         n_min = n2
                         path1 = path2
                     End If
                 Next
                 If n_min > 0 Then
-                    sort_work = AppState._fileRecords(n1)
-                    AppState._fileRecords(n1) = AppState._fileRecords(n_min)
-                    AppState._fileRecords(n_min) = sort_work
+                    sort_work = AppState._folderRecords(n1)
+                    AppState._folderRecords(n1) = AppState._folderRecords(n_min)
+                    AppState._folderRecords(n_min) = sort_work
                 End If
 
                 If n1 Mod 17 = 0 Then
@@ -358,29 +358,29 @@ NE1:
 
         ' 各フォルダに属するファイルの範囲（開始、終了）を求める
         Private Sub arrange()
-            ' Stores each folder's file range as _fileSize (first index) and _flags (last index).
+            ' Stores each folder's file range as _firstFile (first index) and _lastFile (last index).
             ' Example: files 1 to 3 in folder 2 and 4 to 5 in folder 4 give those two folders
-            ' ranges 1 to 3 and 4 to 5. Item 0 is the placeholder with _rowIndex 0, so the first
-            ' range goes to _fileRecords(0). Folders without files keep 0 and 0.
-            Dim oya_sikibetu As Integer = AppState._itemRecords(0)._rowIndex
+            ' ranges 1 to 3 and 4 to 5. Item 0 is the placeholder with _folderIndex 0, so the first
+            ' range goes to _folderRecords(0). Folders without files keep 0 and 0.
+            Dim oya_sikibetu As Integer = AppState._fileRecords(0)._folderIndex
             Dim bgn As Integer
             Dim index As Integer
             Dim oya_xyz As Integer
-            For index = 0 To AppState._itemRecords.Length - 1
-                oya_xyz = AppState._itemRecords(index)._rowIndex
+            For index = 0 To AppState._fileRecords.Length - 1
+                oya_xyz = AppState._fileRecords(index)._folderIndex
                 If oya_sikibetu <> oya_xyz Then
-                    With AppState._fileRecords(oya_sikibetu)
-                        ._fileSize = bgn
-                        ._flags = index - 1
+                    With AppState._folderRecords(oya_sikibetu)
+                        ._firstFile = bgn
+                        ._lastFile = index - 1
                     End With
                     oya_sikibetu = oya_xyz
                     bgn = index
                 End If
             Next index
 
-            With AppState._fileRecords(oya_sikibetu)
-                ._fileSize = bgn
-                ._flags = AppState._itemRecords.Length - 1
+            With AppState._folderRecords(oya_sikibetu)
+                ._firstFile = bgn
+                ._lastFile = AppState._fileRecords.Length - 1
             End With
         End Sub
 
@@ -389,15 +389,15 @@ NE1:
 
             Dim n2 As Integer = 1
             Dim sss As Integer
-            For n2 = 1 To AppState._fileRecords.Length - 1
+            For n2 = 1 To AppState._folderRecords.Length - 1
 
-                With AppState._fileRecords(n2)
-                    If System.IO.Directory.Exists(._fileName) Then
+                With AppState._folderRecords(n2)
+                    If System.IO.Directory.Exists(._path) Then
 
                         Dim folder1_1 As DateTime = _
-                          System.IO.Directory.GetCreationTime(._fileName)
+                          System.IO.Directory.GetCreationTime(._path)
                         Dim folder1_2 As DateTime = _
-                          System.IO.Directory.GetLastWriteTime(._fileName)
+                          System.IO.Directory.GetLastWriteTime(._path)
 
                         date_sa_shori(folder1_1)
                         date_sa_shori(folder1_2)
@@ -405,27 +405,27 @@ NE1:
                         ._createdAt = folder1_1
                         ._modifiedAt = folder1_2
 
-                        ._reserved = FormatDate(folder1_1)
-                        ._comment = FormatDate(folder1_2)
+                        ._createdText = FormatDate(folder1_1)
+                        ._modifiedText = FormatDate(folder1_2)
 
                         ' A second copy of the times is kept as the undo values SyncStoredTimes
                         ' restores.
-                        ._accessedAt = folder1_1
+                        ._originalCreatedAt = folder1_1
                         ._originalModifiedAt = folder1_2
 
                     End If
                 End With
             Next
 
-            For sss = 1 To AppState._itemRecords.Length - 1
+            For sss = 1 To AppState._fileRecords.Length - 1
 
-                With AppState._itemRecords(sss)
-                    If System.IO.File.Exists(._title) Then
+                With AppState._fileRecords(sss)
+                    If System.IO.File.Exists(._path) Then
 
                         Dim file1_1 As DateTime = _
-                          System.IO.Directory.GetCreationTime(._title)
+                          System.IO.Directory.GetCreationTime(._path)
                         Dim file1_2 As DateTime = _
-                          System.IO.Directory.GetLastWriteTime(._title)
+                          System.IO.Directory.GetLastWriteTime(._path)
 
                         date_sa_shori(file1_1)
                         date_sa_shori(file1_2)
@@ -433,11 +433,11 @@ NE1:
                         ._createdDate = file1_1
                         ._modifiedDate = file1_2
 
-                        ._spare = FormatDate(file1_1)
-                        ._note = FormatDate(file1_2)
+                        ._createdText = FormatDate(file1_1)
+                        ._modifiedText = FormatDate(file1_2)
 
-                        ._accessedDate = file1_1
-                        ._originalDate = file1_2
+                        ._originalCreatedDate = file1_1
+                        ._originalModifiedDate = file1_2
 
                     End If
                 End With
@@ -447,10 +447,10 @@ NE1:
             shortpath_get()
 
             ' 長いフォルダ名、ファイル名
-            For n2 = 1 To AppState._fileRecords.Length - 1
+            For n2 = 1 To AppState._folderRecords.Length - 1
                 subete_shortfile(n2)
             Next
-            For sss = 1 To AppState._itemRecords.Length - 1
+            For sss = 1 To AppState._fileRecords.Length - 1
                 mojiretu_shortfile(sss)
             Next
         End Sub
@@ -461,10 +461,10 @@ NE1:
             Dim c_all As Integer
             ' One zero-based slot per folder and per file: 3 folders and 5 files give c_all 7,
             ' slots 0 to 7. An empty item 1 is the placeholder of a scan without files.
-            c_all = AppState._itemRecords.Length - 1 + AppState._fileRecords.Length - 1 - 1
+            c_all = AppState._fileRecords.Length - 1 + AppState._folderRecords.Length - 1 - 1
 
-            If AppState._itemRecords.Length = 2 Then
-                If AppState._itemRecords(1)._title = "" Then
+            If AppState._fileRecords.Length = 2 Then
+                If AppState._fileRecords(1)._path = "" Then
                     c_all = c_all - 1
                 End If
             End If
@@ -476,7 +476,7 @@ NE1:
                 sort_fi()
             End If
 
-            ReDim AppState._taskSlots(c_all)
+            ReDim AppState._rows(c_all)
 
             Dim index As Integer
             Dim bgn As Integer
@@ -484,15 +484,15 @@ NE1:
             Dim w As Integer = 0
 
             ' フォルダの数
-            For index = 1 To AppState._fileRecords.Length - 1
+            For index = 1 To AppState._folderRecords.Length - 1
 
-                ' A folder row has _isDone True and the folder index in _endIndex. Its files
-                ' follow, each with _isDone False and the file index in _startIndex.
-                AppState._taskSlots(w)._isDone = True
-                AppState._taskSlots(w)._endIndex = index
+                ' A folder row has _isFolder True and the folder index in _folderIndex. Its files
+                ' follow, each with _isFolder False and the file index in _fileIndex.
+                AppState._rows(w)._isFolder = True
+                AppState._rows(w)._folderIndex = index
 
-                bgn = AppState._fileRecords(index)._fileSize
-                end_ = AppState._fileRecords(index)._flags
+                bgn = AppState._folderRecords(index)._firstFile
+                end_ = AppState._folderRecords(index)._lastFile
                 w = w + 1
 
                 ' A range bound of 0 marks a folder without files, which gets a folder row only.
@@ -501,9 +501,9 @@ NE1:
                 ' ファイルの数
                 Dim i As Integer
                 For i = bgn To end_
-                    With AppState._itemRecords(i)
-                        AppState._taskSlots(w)._isDone = False
-                        AppState._taskSlots(w)._startIndex = i
+                    With AppState._fileRecords(i)
+                        AppState._rows(w)._isFolder = False
+                        AppState._rows(w)._fileIndex = i
 
                         w = w + 1
                     End With
@@ -537,8 +537,8 @@ NE2:
             font1 = graphics_work.MeasureString(mojiretu, font_work).Width
 
 
-            mojiretu_work = AppState._itemRecords(index)._sourcePath
-            hanni = System.IO.Path.GetExtension(AppState._itemRecords(index)._title)
+            mojiretu_work = AppState._fileRecords(index)._name
+            hanni = System.IO.Path.GetExtension(AppState._fileRecords(index)._path)
 
             font2 = graphics_work.MeasureString(mojiretu_work, font_work).Width
 
@@ -546,13 +546,13 @@ NE2:
             font1 = graphics_work.MeasureString(mojiretu, font_work).Width
 
 
-            mojiretu_work = AppState._itemRecords(index)._sourcePath
+            mojiretu_work = AppState._fileRecords(index)._name
             font2 = graphics_work.MeasureString(mojiretu_work, font_work).Width
-            ' _tooltip keeps the last three characters of the base name plus the extension, and
+            ' _middleCutName keeps the last three characters of the base name plus the extension, and
             ' drops characters before them until it fits. Example: abcdefghij.txt may become
             ' abcd～hij.txt. If no cut fits, the text stays empty.
             If font2 > font1 Then
-                mojiretu_work = System.IO.Path.GetFileNameWithoutExtension(AppState._itemRecords(index)._title)
+                mojiretu_work = System.IO.Path.GetFileNameWithoutExtension(AppState._fileRecords(index)._path)
                 Dim a1 As String = Mid(mojiretu_work, 1, Len(mojiretu_work) - 3)
                 Dim a2 As String = Mid(mojiretu_work, Len(mojiretu_work) - 2, 3)
                 Dim r1 As String
@@ -571,18 +571,18 @@ NE2:
                 filename_kakutyosi = (mojiretu_work)
             End If
 
-            AppState._itemRecords(index)._tooltip = filename_kakutyosi
+            AppState._fileRecords(index)._middleCutName = filename_kakutyosi
 
 
             font1 = graphics_work.MeasureString(mojiretu, font_work).Width
 
 
-            mojiretu_work = AppState._itemRecords(index)._sourcePath
+            mojiretu_work = AppState._fileRecords(index)._name
             font2 = graphics_work.MeasureString(mojiretu_work, font_work).Width
-            ' _description keeps only the front of the base name, then ～ and the extension. If no
-            ' cut fits, the _tooltip text is kept.
+            ' _frontName keeps only the front of the base name, then ～ and the extension. If no
+            ' cut fits, the _middleCutName text is kept.
             If font2 > font1 Then
-                mojiretu_work = System.IO.Path.GetFileNameWithoutExtension(AppState._itemRecords(index)._title)
+                mojiretu_work = System.IO.Path.GetFileNameWithoutExtension(AppState._fileRecords(index)._path)
                 Dim r1 As String
                 For ii2 = Len(mojiretu_work) To 1 Step -1
                     r1 = Mid(mojiretu_work, 1, ii2) & "～" & hanni
@@ -599,18 +599,18 @@ NE2:
             End If
 
 
-            AppState._itemRecords(index)._description = filename_kakutyosi
+            AppState._fileRecords(index)._frontName = filename_kakutyosi
 
             font1 = graphics_work.MeasureString(mojiretu, font_work).Width
 
 
-            mojiretu_work = AppState._itemRecords(index)._sourcePath
+            mojiretu_work = AppState._fileRecords(index)._name
 
             font2 = graphics_work.MeasureString(mojiretu_work, font_work).Width
 
             Dim f As Single
 
-            ' _scale is the largest size, stepping down from 13.3 by 0.25 to 1.05, at which the
+            ' _fontSize is the largest size, stepping down from 13.3 by 0.25 to 1.05, at which the
             ' whole name fits. It is -1 when the name already fits, and unchanged when no size
             ' fits.
             If font2 > font1 Then
@@ -620,14 +620,14 @@ NE2:
       New Font(AppState._logMessage, f)).Width
 
                     If font2 <= font1 Then
-                        AppState._itemRecords(index)._scale = f
+                        AppState._fileRecords(index)._fontSize = f
                         f = 0
                     End If
 
                     f = f - 0.25
                 Loop Until f < 1
             Else
-                AppState._itemRecords(index)._scale = -1
+                AppState._fileRecords(index)._fontSize = -1
             End If
 
 
@@ -637,7 +637,7 @@ NE2:
         Private Sub subete_shortfile(ByVal index As Integer)
 
             ' Folder names are measured against a longer reference text at 12 points.
-            ' _displayName, _extension and _ratio mirror the three file forms, without an
+            ' _middleCutName, _frontName and _fontSize mirror the three file forms, without an
             ' extension.
             Dim mojiretu As String = "あいうえおかきくけこさしすせそた0"
             Dim bitmap_work As Bitmap
@@ -655,7 +655,7 @@ NE2:
             font1 = graphics_work.MeasureString(mojiretu, font_work).Width
 
 
-            mojiretu_work = AppState._fileRecords(index)._folderPath
+            mojiretu_work = AppState._folderRecords(index)._name
 
             font2 = graphics_work.MeasureString(mojiretu_work, font_work).Width
 
@@ -663,10 +663,10 @@ NE2:
             font1 = graphics_work.MeasureString(mojiretu, font_work).Width
 
 
-            mojiretu_work = AppState._fileRecords(index)._folderPath
+            mojiretu_work = AppState._folderRecords(index)._name
             font2 = graphics_work.MeasureString(mojiretu_work, font_work).Width
             If font2 > font1 Then
-                mojiretu_work = System.IO.Path.GetFileName(AppState._fileRecords(index)._fileName)
+                mojiretu_work = System.IO.Path.GetFileName(AppState._folderRecords(index)._path)
                 Dim a1 As String = Mid(mojiretu_work, 1, Len(mojiretu_work) - 3)
 
                 Dim a2 As String = Mid(mojiretu_work, Len(mojiretu_work) - 2, 3)
@@ -686,16 +686,16 @@ NE2:
                 filename_kakutyosi = (mojiretu_work)
             End If
 
-            AppState._fileRecords(index)._displayName = filename_kakutyosi
+            AppState._folderRecords(index)._middleCutName = filename_kakutyosi
 
 
             font1 = graphics_work.MeasureString(mojiretu, font_work).Width
 
 
-            mojiretu_work = AppState._fileRecords(index)._folderPath
+            mojiretu_work = AppState._folderRecords(index)._name
             font2 = graphics_work.MeasureString(mojiretu_work, font_work).Width
             If font2 > font1 Then
-                mojiretu_work = System.IO.Path.GetFileName(AppState._fileRecords(index)._fileName)
+                mojiretu_work = System.IO.Path.GetFileName(AppState._folderRecords(index)._path)
                 Dim r1 As String
                 For ii2 = Len(mojiretu_work) To 1 Step -1
                     r1 = Mid(mojiretu_work, 1, ii2) & "～"
@@ -712,12 +712,12 @@ NE2:
             End If
 
 
-            AppState._fileRecords(index)._extension = filename_kakutyosi
+            AppState._folderRecords(index)._frontName = filename_kakutyosi
 
             font1 = graphics_work.MeasureString(mojiretu, font_work).Width
 
 
-            mojiretu_work = AppState._fileRecords(index)._folderPath
+            mojiretu_work = AppState._folderRecords(index)._name
 
             font2 = graphics_work.MeasureString(mojiretu_work, font_work).Width
 
@@ -730,14 +730,14 @@ NE2:
       New Font(AppState._logMessage, f)).Width
 
                     If font2 <= font1 Then
-                        AppState._fileRecords(index)._ratio = f
+                        AppState._folderRecords(index)._fontSize = f
                         f = 0
                     End If
 
                     f = f - 0.25
                 Loop Until f < 1
             Else
-                AppState._fileRecords(index)._ratio = -1
+                AppState._folderRecords(index)._fontSize = -1
             End If
 
         End Sub
@@ -825,7 +825,7 @@ NE2:
             ' beside the root folder.
             CollectMismatches()
             file_()
-            file_open_save(AppState._fileRecords(1)._fileName)
+            file_open_save(AppState._folderRecords(1)._path)
         End Sub
 
         ' ファイル オープン、クローズ
@@ -861,8 +861,8 @@ NE2:
             ' the last Directory record in the log folder 1, the scanned root, which get_uniqueid
             ' reads as the old root. The restore routines fill their arrays from the top index
             ' down, so each entry returns to the index it was written from.
-            For gg = AppState._itemRecords.Length - 1 To 0 Step -1
-                file_path = AppState._itemRecords(gg)._title
+            For gg = AppState._fileRecords.Length - 1 To 0 Step -1
+                file_path = AppState._fileRecords(gg)._path
 
                 If System.IO.File.Exists(file_path) Then
 
@@ -880,9 +880,9 @@ NE2:
                 End If
 
             Next gg
-            For zs = AppState._fileRecords.Length - 1 To 0 Step -1
+            For zs = AppState._folderRecords.Length - 1 To 0 Step -1
 
-                zp = AppState._fileRecords(zs)._fileName
+                zp = AppState._folderRecords(zs)._path
                 If System.IO.Directory.Exists(zp) Then
 
                     fo_fileinfo = New System.IO.FileInfo(zp)
@@ -968,33 +968,33 @@ NE2:
             ' pending flag are written to disk, and all flags are cleared afterwards.
             Dim n3 As Integer
             Dim n4 As Integer
-            For n3 = AppState._itemRecords.Length - 1 To 0 Step -1
-                With AppState._itemRecords(n3)
-                    ._modifiedDate = ._originalDate
-                    ._note = FormatDate(._modifiedDate)
-                    ._createdDate = ._accessedDate
-                    ._spare = FormatDate(._createdDate)
-                    ' For files, _isMarked selects creation time and _isHidden last-write time.
-                    ' For folders, _isSelected selects creation and _isReadOnly last-write time.
-                    If ._isHidden Or ._isMarked Then
+            For n3 = AppState._fileRecords.Length - 1 To 0 Step -1
+                With AppState._fileRecords(n3)
+                    ._modifiedDate = ._originalModifiedDate
+                    ._modifiedText = FormatDate(._modifiedDate)
+                    ._createdDate = ._originalCreatedDate
+                    ._createdText = FormatDate(._createdDate)
+                    ' For files, _createdChanged selects creation time and _modifiedChanged last-write time.
+                    ' For folders, _createdChanged selects creation and _modifiedChanged last-write time.
+                    If ._modifiedChanged Or ._createdChanged Then
                         SetFileTime(n3)
                     End If
-                    ._isHidden = False
-                    ._isMarked = False
+                    ._modifiedChanged = False
+                    ._createdChanged = False
                 End With
             Next
 
-            For n4 = AppState._fileRecords.Length - 1 To 0 Step -1
-                With AppState._fileRecords(n4)
+            For n4 = AppState._folderRecords.Length - 1 To 0 Step -1
+                With AppState._folderRecords(n4)
                     ._modifiedAt = ._originalModifiedAt
-                    ._comment = FormatDate(._modifiedAt)
-                    ._createdAt = ._accessedAt
-                    ._reserved = FormatDate(._createdAt)
-                    If ._isReadOnly Or ._isSelected Then
+                    ._modifiedText = FormatDate(._modifiedAt)
+                    ._createdAt = ._originalCreatedAt
+                    ._createdText = FormatDate(._createdAt)
+                    If ._modifiedChanged Or ._createdChanged Then
                         SetFolderTime(n4)
                     End If
-                    ._isReadOnly = False
-                    ._isSelected = False
+                    ._modifiedChanged = False
+                    ._createdChanged = False
                 End With
             Next
         End Sub
@@ -1004,16 +1004,16 @@ NE2:
             AppState._standbyStatus = "ファイル日付書換中"
 
             ' Only existing files with at least one pending flag are written.
-            For n4 As Integer = AppState._itemRecords.Length - 1 To 0 Step -1
-                With AppState._itemRecords(n4)
-                    If File.Exists(._title) Then
-                        If ._isHidden Or ._isMarked Then
+            For n4 As Integer = AppState._fileRecords.Length - 1 To 0 Step -1
+                With AppState._fileRecords(n4)
+                    If File.Exists(._path) Then
+                        If ._modifiedChanged Or ._createdChanged Then
                             SetFileTime(n4)
                         End If
                     End If
                 End With
 
-                AppState._statusMessage = CStr(nf_fi_count - n4) & "/" & CStr(nf_fd_count + nf_fi_count) & "  " & AppState._itemRecords(n4)._title
+                AppState._statusMessage = CStr(nf_fi_count - n4) & "/" & CStr(nf_fd_count + nf_fi_count) & "  " & AppState._fileRecords(n4)._path
                 AppState._selectedPath = "-" & CStr(nf_fd_count * 0 + nf_fi_count - n4)
                 AppState._unusedText = CStr(nf_fd_count * 0 + nf_fi_count - n4) & "/" & CStr(nf_fd_count + nf_fi_count)
             Next
@@ -1023,16 +1023,16 @@ NE2:
         Public Sub ApplyFolderTimes()
             AppState._standbyStatus = "フォルダ日付書換中"
 
-            For n5 As Integer = AppState._fileRecords.Length - 1 To 0 Step -1
-                With AppState._fileRecords(n5)
-                    If System.IO.Directory.Exists(._fileName) Then
-                        If ._isReadOnly Or ._isSelected Then
+            For n5 As Integer = AppState._folderRecords.Length - 1 To 0 Step -1
+                With AppState._folderRecords(n5)
+                    If System.IO.Directory.Exists(._path) Then
+                        If ._modifiedChanged Or ._createdChanged Then
                             SetFolderTime(n5)
                         End If
                     End If
                 End With
 
-                AppState._statusMessage = CStr(nf_fd_count + nf_fi_count - n5) & "/" & CStr(nf_fd_count + nf_fi_count) & "  " & AppState._fileRecords(n5)._fileName
+                AppState._statusMessage = CStr(nf_fd_count + nf_fi_count - n5) & "/" & CStr(nf_fd_count + nf_fi_count) & "  " & AppState._folderRecords(n5)._path
                 AppState._selectedPath = "-" & CStr(nf_fd_count * 0 + nf_fi_count - n5)
                 AppState._unusedText = CStr(nf_fd_count * 0 + nf_fi_count - n5) & "/" & _
                   CStr(nf_fd_count + nf_fi_count)
@@ -1043,9 +1043,9 @@ NE2:
             Dim k1 As Integer = 0
             Dim f_path As String
 
-            With AppState._itemRecords(n2)
+            With AppState._fileRecords(n2)
 NE:
-                f_path = ._title
+                f_path = ._path
 
                 ' Does nothing when the file no longer exists.
                 If File.Exists(f_path) Then
@@ -1065,10 +1065,10 @@ NE:
 
                         ' A failed write still gets read-only back before the retry.
                         Try
-                            If ._isMarked And writeCreated Then
+                            If ._createdChanged And writeCreated Then
                                 fi_fileinfo.CreationTime = ._createdDate
                             End If
-                            If ._isHidden And writeModified Then
+                            If ._modifiedChanged And writeModified Then
                                 fi_fileinfo.LastWriteTime = ._modifiedDate
                             End If
                         Finally
@@ -1077,10 +1077,10 @@ NE:
                         End Try
                     Else
 
-                        If ._isMarked And writeCreated Then
+                        If ._createdChanged And writeCreated Then
                             fi_fileinfo.CreationTime = ._createdDate
                         End If
-                        If ._isHidden And writeModified Then
+                        If ._modifiedChanged And writeModified Then
                             fi_fileinfo.LastWriteTime = ._modifiedDate
                         End If
                     End If
@@ -1105,9 +1105,9 @@ NE:
             Dim f_path As String
 
 NE:
-            With AppState._fileRecords(n2)
+            With AppState._folderRecords(n2)
 
-                f_path = ._fileName
+                f_path = ._path
 
                 If System.IO.Directory.Exists(f_path) Then
 
@@ -1119,11 +1119,11 @@ NE:
 
                 ' Same six attempts as SetFileTime; folders get no read-only step.
                 Try
-                    If ._isSelected And writeCreated Then
+                    If ._createdChanged And writeCreated Then
                         fi_fileinfo.CreationTime = ._createdAt
 
                     End If
-                    If ._isReadOnly And writeModified Then
+                    If ._modifiedChanged And writeModified Then
                         fi_fileinfo.LastWriteTime = ._modifiedAt
                     End If
 
@@ -1304,8 +1304,8 @@ NE:
             j1 = 0
 
             ' 初期設定
-            ReDim AppState._fileRecords(nf_fd_count2)
-            ReDim AppState._itemRecords(nf_fi_count2)
+            ReDim AppState._folderRecords(nf_fd_count2)
+            ReDim AppState._fileRecords(nf_fi_count2)
 
             Do
                 msg = ""
@@ -1376,27 +1376,27 @@ NE:
                     ' The times now on disk become the undo values for SyncStoredTimes, and the
                     ' logged times become the targets. Both flags are set, so SetFileTime writes
                     ' creation and last-write time.
-                    With AppState._itemRecords(nf_fi_count2)
+                    With AppState._fileRecords(nf_fi_count2)
                         If System.IO.File.Exists(file_ue_name) Then
                             Dim fc As Date = System.IO.File.GetCreationTime(file_ue_name)
                             Dim fw As Date = System.IO.File.GetLastWriteTime(file_ue_name)
                             date_sa_shori(fc)
                             date_sa_shori(fw)
-                            ._accessedDate = fc
-                            ._originalDate = fw
+                            ._originalCreatedDate = fc
+                            ._originalModifiedDate = fw
                         End If
 
                         ._createdDate = Year_file_write2
-                        ._spare = FormatDate(Year_file_write2)
+                        ._createdText = FormatDate(Year_file_write2)
 
                         ._modifiedDate = Date_file_write1
-                        ._note = FormatDate(Date_file_write1)
+                        ._modifiedText = FormatDate(Date_file_write1)
 
-                        ._isMarked = True
-                        ._isHidden = True
+                        ._createdChanged = True
+                        ._modifiedChanged = True
 
-                        ._title = file_ue_name
-                        ._sourcePath = System.IO.Path.GetFileName(file_ue_name)
+                        ._path = file_ue_name
+                        ._name = System.IO.Path.GetFileName(file_ue_name)
                         mojiretu_shortfile(nf_fi_count2)
                         Try
                             ._icon = _
@@ -1411,27 +1411,27 @@ NE:
 
                     ' Anything read as a kind other than File lands here as a folder, again filled
                     ' from the top index down.
-                    With AppState._fileRecords(nf_fd_count2)
+                    With AppState._folderRecords(nf_fd_count2)
                         If System.IO.Directory.Exists(file_ue_name) Then
                             Dim fc As Date = System.IO.Directory.GetCreationTime(file_ue_name)
                             Dim fw As Date = System.IO.Directory.GetLastWriteTime(file_ue_name)
                             date_sa_shori(fc)
                             date_sa_shori(fw)
-                            ._accessedAt = fc
+                            ._originalCreatedAt = fc
                             ._originalModifiedAt = fw
                         End If
 
                         ._createdAt = Year_file_write2
-                        ._reserved = FormatDate(Year_file_write2)
+                        ._createdText = FormatDate(Year_file_write2)
 
                         ._modifiedAt = Date_file_write1
-                        ._comment = FormatDate(Date_file_write1)
+                        ._modifiedText = FormatDate(Date_file_write1)
 
-                        ._isSelected = True
-                        ._isReadOnly = True
+                        ._createdChanged = True
+                        ._modifiedChanged = True
 
-                        ._fileName = file_ue_name
-                        ._folderPath = System.IO.Path.GetFileName(file_ue_name)
+                        ._path = file_ue_name
+                        ._name = System.IO.Path.GetFileName(file_ue_name)
 
                         subete_shortfile(nf_fd_count2)
 
@@ -1471,7 +1471,7 @@ line_end:
             ' root, which the restore put back at that index.
             file_()
 
-            Dim h As String = AppState._fileRecords(1)._fileName
+            Dim h As String = AppState._folderRecords(1)._path
             file_open_save(h)
 
             AppState._standbyStatus = "日付復元終了"
@@ -1511,8 +1511,8 @@ line_end:
             Dim n09 As String
             j1 = 0
 
-            ReDim AppState._fileRecords(nf_fd_count2)
-            ReDim AppState._itemRecords(nf_fi_count2)
+            ReDim AppState._folderRecords(nf_fd_count2)
+            ReDim AppState._fileRecords(nf_fi_count2)
 
             Do
                 msg = ""
@@ -1595,27 +1595,27 @@ line_end:
 
 
                 If hanni_ok = False Then
-                    With AppState._itemRecords(nf_fi_count2)
+                    With AppState._fileRecords(nf_fi_count2)
                         If System.IO.File.Exists(file_ue_name) Then
                             Dim fc As Date = System.IO.File.GetCreationTime(file_ue_name)
                             Dim fw As Date = System.IO.File.GetLastWriteTime(file_ue_name)
                             date_sa_shori(fc)
                             date_sa_shori(fw)
-                            ._accessedDate = fc
-                            ._originalDate = fw
+                            ._originalCreatedDate = fc
+                            ._originalModifiedDate = fw
                         End If
 
                         ._createdDate = Year_file_write2
-                        ._spare = FormatDate(Year_file_write2)
+                        ._createdText = FormatDate(Year_file_write2)
 
                         ._modifiedDate = Date_file_write1
-                        ._note = FormatDate(Date_file_write1)
+                        ._modifiedText = FormatDate(Date_file_write1)
 
-                        ._isMarked = True
-                        ._isHidden = True
+                        ._createdChanged = True
+                        ._modifiedChanged = True
 
-                        ._title = file_ue_name
-                        ._sourcePath = System.IO.Path.GetFileName(file_ue_name)
+                        ._path = file_ue_name
+                        ._name = System.IO.Path.GetFileName(file_ue_name)
 
                         mojiretu_shortfile(nf_fi_count2)
 
@@ -1629,27 +1629,27 @@ line_end:
                     End With
                 Else
 
-                    With AppState._fileRecords(nf_fd_count2)
+                    With AppState._folderRecords(nf_fd_count2)
                         If System.IO.Directory.Exists(file_ue_name) Then
                             Dim fc As Date = System.IO.Directory.GetCreationTime(file_ue_name)
                             Dim fw As Date = System.IO.Directory.GetLastWriteTime(file_ue_name)
                             date_sa_shori(fc)
                             date_sa_shori(fw)
-                            ._accessedAt = fc
+                            ._originalCreatedAt = fc
                             ._originalModifiedAt = fw
                         End If
 
                         ._createdAt = Year_file_write2
-                        ._reserved = FormatDate(Year_file_write2)
+                        ._createdText = FormatDate(Year_file_write2)
 
                         ._modifiedAt = Date_file_write1
-                        ._comment = FormatDate(Date_file_write1)
+                        ._modifiedText = FormatDate(Date_file_write1)
 
-                        ._isSelected = True
-                        ._isReadOnly = True
+                        ._createdChanged = True
+                        ._modifiedChanged = True
 
-                        ._fileName = file_ue_name
-                        ._folderPath = System.IO.Path.GetFileName(file_ue_name)
+                        ._path = file_ue_name
+                        ._name = System.IO.Path.GetFileName(file_ue_name)
 
                         subete_shortfile(nf_fd_count2)
 
@@ -1682,7 +1682,7 @@ line_end:
 
             file_()
 
-            Dim h As String = AppState._fileRecords(1)._fileName
+            Dim h As String = AppState._folderRecords(1)._path
             file_open_save(h)
 
             AppState._standbyStatus = "日付復元終了"
@@ -1773,10 +1773,10 @@ line_end:
         ' 各フォルダに属するファイルの範囲を求める
         Private Sub sort_fi()
 
-            If AppState._itemRecords.Length = 1 Then
+            If AppState._fileRecords.Length = 1 Then
                 Exit Sub
             End If
-            If AppState._itemRecords(1)._title = "" Then
+            If AppState._fileRecords(1)._path = "" Then
                 Exit Sub
             End If
 
@@ -1784,10 +1784,10 @@ line_end:
 
             Dim Path_name_f1 As String
             Dim folder_index As Integer
-            folder_index = AppState._itemRecords.Length - 1
-            Path_name_f1 = System.IO.Path.GetDirectoryName(AppState._itemRecords(folder_index)._title)
+            folder_index = AppState._fileRecords.Length - 1
+            Path_name_f1 = System.IO.Path.GetDirectoryName(AppState._fileRecords(folder_index)._path)
 
-            r2 = AppState._fileRecords.Length - 1
+            r2 = AppState._folderRecords.Length - 1
 
             Dim RR1 As Integer
             Dim Path_name_r1 As String
@@ -1799,19 +1799,19 @@ line_end:
             ' and looks up each group's folder searching down from r2. r2 moves below every match,
             ' so groups must appear in the same order as their folders. Paths must match exactly,
             ' including case.
-            For RR1 = AppState._itemRecords.Length - 2 To 0 Step -1
+            For RR1 = AppState._fileRecords.Length - 2 To 0 Step -1
                 ' パスの取り出し
-                Path_name_f2 = System.IO.Path.GetDirectoryName(AppState._itemRecords(RR1)._title)
+                Path_name_f2 = System.IO.Path.GetDirectoryName(AppState._fileRecords(RR1)._path)
 
                 If Path_name_f1 <> Path_name_f2 Then
                     k_mae = RR1 + 1
                     For a1 = r2 To 1 Step -1
-                        Path_name_r1 = AppState._fileRecords(a1)._fileName
+                        Path_name_r1 = AppState._folderRecords(a1)._path
 
                         If Path_name_f1 = Path_name_r1 Then
                             ' k_mae is the group's first file index and folder_index its last.
-                            AppState._fileRecords(a1)._fileSize = k_mae
-                            AppState._fileRecords(a1)._flags = folder_index
+                            AppState._folderRecords(a1)._firstFile = k_mae
+                            AppState._folderRecords(a1)._lastFile = folder_index
                             r2 = a1 - 1
                         End If
                     Next
@@ -1833,9 +1833,9 @@ line_end:
             Dim n2 As Integer
             Dim err_folder As Boolean
 
-            For n1 = 1 To AppState._itemRecords.Length - 1
-                With AppState._itemRecords(n1)
-                    path_work = ._title
+            For n1 = 1 To AppState._fileRecords.Length - 1
+                With AppState._fileRecords(n1)
+                    path_work = ._path
                     ' The empty item 1 that a scan without files leaves is no file to check.
                     If path_work = "" Then Continue For
                     err_file = False
@@ -1861,9 +1861,9 @@ line_end:
 
             midashi = "日付変更にに失敗したフォルダ"
 
-            For n2 = 1 To AppState._fileRecords.Length - 1
-                With AppState._fileRecords(n2)
-                    path_work = ._fileName
+            For n2 = 1 To AppState._folderRecords.Length - 1
+                With AppState._folderRecords(n2)
+                    path_work = ._path
                     err_folder = False
                     If System.IO.Directory.GetCreationTime(path_work) <> ._createdAt AndAlso (._createdAt.Year <> 1900 And ._createdAt.Year <> 2099) Then
                         err_folder = True
