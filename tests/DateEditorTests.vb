@@ -295,13 +295,13 @@ Public Class DateEditorTests
 
     <Fact>
     Public Sub EvenSecondModeRoundsDatesDown()
-        AppState._isPaused = True
+        AppState._evenSeconds = True
         Try
             File.SetLastWriteTime(FileA, Old.AddSeconds(1))
             LoadFolder(Tree)
             Assert.Equal(Old, FileRow(FileA)._modifiedDate)
         Finally
-            AppState._isPaused = False
+            AppState._evenSeconds = False
         End Try
     End Sub
 

@@ -3,7 +3,7 @@ Imports System.Threading
 Namespace App.DateStamp
 Module AppState
     Public _appMutex As Mutex
-    Public _isIdle As Boolean = True
+    Public _allowSystemSubfolders As Boolean = True
     Public _worker As New TimestampSync
     ''' <summary>
     ''' The members number 0 to 12 in this order, so inserting one shifts every later value.
@@ -114,8 +114,8 @@ Module AppState
     Public _pendingFile As String = ""
     Public _currentFile As String
     Public _isCancelled As Boolean = False
-    Public _isPaused As Boolean = False
-    Public _previousFile As String
+    Public _evenSeconds As Boolean = False
+    Public _osName As String
     Public _processedCount As Integer
     Public _totalCount As Integer
     Public _errorCount As Integer
@@ -124,21 +124,21 @@ Module AppState
     Public _statusMessage As String = ""
     Public _lastError As String = ""
     Public _dateListCache As String
-    Public _progressMax As Integer = 100
+    Public _itemPause As Integer = 100
     Public _isBusy As Boolean = False
     Public _isLoaded As Boolean = False
     Public _selectedPath As String = ""
     Public _unusedText As String = ""
-    Public _progressValue As Integer = 100
+    Public _stagePause As Integer = 100
     Public _backupPath As String
     Public _isChecked As Boolean = False
     Public _searchText As String = ""
-    Public _hasChanges As Boolean = False
-    Public _isRefreshing As Boolean = False
-    Public _isExporting As Boolean = False
-    Public _isImporting As Boolean = False
-    Public _logMessage As String
-    Public _retryCount As Integer
+    Public _loadRestoreFile As Boolean = False
+    Public _loadFolder As Boolean = False
+    Public _applyDates As Boolean = False
+    Public _restoreDates As Boolean = False
+    Public _fontName As String
+    Public _yearOffset As Integer
     ''' <summary>
     ''' Holds one element, index 0, until it is resized.
     ''' </summary>

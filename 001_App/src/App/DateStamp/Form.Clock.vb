@@ -296,8 +296,8 @@ Public Class ClockForm
                 End If
             End If
             MinuteUp = 0
-            ' Seconds stay even while AppState._isPaused is set; for example, 37 becomes 36.
-            If AppState._isPaused Then
+            ' Seconds stay even while AppState._evenSeconds is set; for example, 37 becomes 36.
+            If AppState._evenSeconds Then
                 _secondHand = CInt(Int(_secondHand / 2) * 2)
             End If
             ' Last values drawn; if the time is unchanged, the repaint is skipped.

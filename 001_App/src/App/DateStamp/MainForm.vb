@@ -79,7 +79,7 @@ Public Class MainForm
 
         ValidateFolder(Me.FolderPath)
 
-        _isRefreshing = True
+        _loadFolder = True
         isBusy = True
         Me.TopMost = False
         ' Lets the status panel paint before the worker starts.
@@ -181,16 +181,16 @@ Public Class MainForm
         ' the prefix.
         Dim padded As String = folder + "                    "
         Dim flg_ As Boolean = False
-        ' Subfolders of C:\Windows pass only while _isIdle is set. The folder itself, compared
+        ' Subfolders of C:\Windows pass only while _allowSystemSubfolders is set. The folder itself, compared
         ' lowercased, is always refused.
         If Mid(padded, 1, 10) = "C:\Windows" Then
             flg_ = True
-            If _isIdle Then flg_ = False
+            If _allowSystemSubfolders Then flg_ = False
             If folder.ToLower = "c:\windows" Then flg_ = True
         End If
         If Mid(padded, 1, 16) = "C:\Program Files" Then
             flg_ = True
-            If _isIdle Then flg_ = False
+            If _allowSystemSubfolders Then flg_ = False
             If folder.ToLower = "c:\program files" Then flg_ = True
             If folder.ToLower = "c:\program files(86)" Then flg_ = True
             If folder.ToLower = "c:\program files(x86)" Then flg_ = True
@@ -198,7 +198,7 @@ Public Class MainForm
         End If
         If Mid(padded, 1, 14) = "C:\ProgramData" Then
             flg_ = True
-            If _isIdle Then flg_ = False
+            If _allowSystemSubfolders Then flg_ = False
             If folder.ToLower = "c:\programdata" Then flg_ = True
         End If
         ' Refuses a bare drive root such as "D:\", unless the drive is removable or a RAM disk.
@@ -275,28 +275,28 @@ Public Class MainForm
     Private Sub BackgroundWorker1_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         If isClosing Then _worker.BeginExit()
 
-        If _isRefreshing Then
+        If _loadFolder Then
             _worker.Run(FolderPath)
             markerStart = 0
             ' After each load the marker spans every row, from 0 to the last _rows index.
             markerEnd = _rows.Length - 1
         End If
-        If _hasChanges Then
+        If _loadRestoreFile Then
             _worker.RestoreFromLog(FolderPath)
             markerStart = 0
             markerEnd = _rows.Length - 1
         End If
-        If _isExporting Then
+        If _applyDates Then
             _worker.ApplyFolderTimes()
             _worker.ApplyFileTimes()
             ' SaveRestoreFile is skipped while closing, so the exit path only applies dates.
             If isClosing = False Then _worker.SaveRestoreFile()
         End If
-        If _isImporting Then _worker.SyncStoredTimes()
-        _isRefreshing = False
-        _hasChanges = False
-        _isExporting = False
-        _isImporting = False
+        If _restoreDates Then _worker.SyncStoredTimes()
+        _loadFolder = False
+        _loadRestoreFile = False
+        _applyDates = False
+        _restoreDates = False
 
         ' isBusy is cleared before completionHandled. When the timer sees the completion signal,
         ' it must already see the worker as finished.
@@ -1007,9 +1007,9 @@ Public Class MainForm
             If .Items.Count <= 4 Then
                 .Items.Clear()
                 ' In even-second mode only 00, 02 … 58 are offered. This list is built only once,
-                ' so _isPaused has to be settled before the editor first opens; Form1_Load calls
+                ' so _evenSeconds has to be settled before the editor first opens; Form1_Load calls
                 ' GetWindowsVersion for that.
-                If _isPaused Then
+                If _evenSeconds Then
                     For i = 0 To 58 Step 2
                         y = Microsoft.VisualBasic.Right("00" & i, 2)
                         .Items.Add(y)
@@ -1022,7 +1022,7 @@ Public Class MainForm
                 End If
 
             End If
-            If _isPaused Then
+            If _evenSeconds Then
                 ' An odd second selects the entry below it: 07 gives index 3, which shows "06".
                 ' editSecond still keeps the true 7.
                 .SelectedIndex = Int(t.Second / 2)
@@ -1084,7 +1084,7 @@ Public Class MainForm
 
                 ' isClosing makes DoWork call _worker.BeginExit and skip SaveRestoreFile, and
                 ' makes the timer call End when the work finishes. A load still running reads
-                ' _isExporting when it is done, so the worker is started only when idle.
+                ' _applyDates when it is done, so the worker is started only when idle.
                 isClosing = True
                 closeStartTime = Now
 
@@ -1095,7 +1095,7 @@ Public Class MainForm
                 StatusGroup.Enabled = True
                 StatusGroup.BringToFront()
                 FileList.Visible = False
-                _isExporting = True
+                _applyDates = True
                 isBusy = True
                 If Not BackgroundWorker1.IsBusy Then BackgroundWorker1.RunWorkerAsync()
                 RefreshTimer.Interval = 100
@@ -1117,7 +1117,7 @@ Public Class MainForm
         formLoading = False
         DateEditPanel.Visible = False
         FileList.Enabled = False
-        _logMessage = System.Windows.Forms.Control.DefaultFont.Name
+        _fontName = System.Windows.Forms.Control.DefaultFont.Name
         StatusGroup.Location = DateTextBox.Location
         Me.Icon = System.Drawing.Icon.ExtractAssociatedIcon(Application.ExecutablePath)
         GetWindowsVersion()
@@ -1517,7 +1517,7 @@ Public Class MainForm
 
         日時一括復元()
 
-        _isExporting = True
+        _applyDates = True
         isBusy = True
         TopMost = False
         Application.DoEvents()
@@ -1531,7 +1531,7 @@ Public Class MainForm
         StatusGroup.Visible = True
         MsgBox("日時一括復元の前に該当フォルダ内の全サブフォルダとファイルを閉じて下さい" & vbCrLf & _
         "そうしないと日時の変更が正常に行えません")
-        _isImporting = True
+        _restoreDates = True
 
         isBusy = True
         Me.TopMost = False
@@ -1574,7 +1574,7 @@ sinpai:
             Case 1 : Me.MiddleNameMenuItem.Checked = True
             Case 0 : Me.ShrinkNameMenuItem.Checked = True
         End Select
-        If _isPaused Then
+        If _evenSeconds Then
             If copiedModified.Second Mod 2 = 1 Then copiedModified = DateAdd(DateInterval.Second, -1, copiedModified)
             If copiedCreated.Second Mod 2 = 1 Then copiedCreated = DateAdd(DateInterval.Second, -1, copiedCreated)
         End If
@@ -1797,7 +1797,7 @@ sinpai:
         Me.TopMost = False
 
         ' Makes DoWork call RestoreFromLog with the path held in FolderPath.
-        _hasChanges = True
+        _loadRestoreFile = True
 
         Application.DoEvents()
         BackgroundWorker1.RunWorkerAsync()
@@ -1818,7 +1818,7 @@ sinpai:
             End If
         End With
         ' In even-second mode an odd second is rounded down: 12:00:07 becomes 12:00:06.
-        If _isPaused Then
+        If _evenSeconds Then
             Dim sw = copiedCreated.Second
             If sw Mod 2 = 1 Then copiedCreated = DateAdd(DateInterval.Second, -1, copiedCreated)
         End If
@@ -1863,7 +1863,7 @@ sinpai:
                 copiedModified = _fileRecords(en3)._modifiedDate
             End If
         End With
-        If _isPaused Then
+        If _evenSeconds Then
             Dim sw = copiedModified.Second
             If sw Mod 2 = 1 Then copiedModified = DateAdd(DateInterval.Second, -1, copiedModified)
         End If
@@ -2209,10 +2209,10 @@ sinpai:
             End If
         End If
 
-        _previousFile = os_name
+        _osName = os_name
         ' These versions switch the app to even-second mode.
         If os_name = "Windows10" Or os_name = "Windows11" Or os_name = "Windows8.1" Then
-            _isPaused = True
+            _evenSeconds = True
         End If
         Return os_name
     End Function

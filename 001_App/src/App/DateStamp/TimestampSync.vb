@@ -30,10 +30,10 @@ Namespace App.DateStamp
             ' puts the root in _folderRecords(1).
             ReDim AppState._folderRecords(1)
             ReDim AppState._fileRecords(1)
-            AppState._progressMax = 0
+            AppState._itemPause = 0
 
-            ' Pause between stages is twice _progressValue in milliseconds; 50 gives 100 ms.
-            Dim wait_time As Integer = AppState._progressValue * 2
+            ' Pause between stages is twice _stagePause in milliseconds; 50 gives 100 ms.
+            Dim wait_time As Integer = AppState._stagePause * 2
             Threading.Thread.Sleep(wait_time)
 
             ' Order matters. search2 reads the depth that fi_fd_section_get stores. arrange needs
@@ -307,10 +307,10 @@ NE1:
 
         ' 速度調整と強制終了の確認
         Private Sub spped_do()
-            ' Sleeps _progressMax milliseconds per item when positive, and Run sets it to 0. A
+            ' Sleeps _itemPause milliseconds per item when positive, and Run sets it to 0. A
             ' file at _exitFlagPath ends the process after a message.
-            If AppState._progressMax > 0 Then
-                Threading.Thread.Sleep(AppState._progressMax)
+            If AppState._itemPause > 0 Then
+                Threading.Thread.Sleep(AppState._itemPause)
             End If
             If File.Exists(AppState._exitFlagPath) Then
                 AppState._isDirty = True
@@ -470,9 +470,9 @@ NE1:
             End If
 
 
-            ' When _hasChanges is set, sort_fi rebuilds the ranges from the file paths; the
+            ' When _loadRestoreFile is set, sort_fi rebuilds the ranges from the file paths; the
             ' restore routines never call arrange.
-            If AppState._hasChanges Then
+            If AppState._loadRestoreFile Then
                 sort_fi()
             End If
 
@@ -528,7 +528,7 @@ NE2:
             Dim mojiretu_work As String
 
             Dim filename_kakutyosi As String = ""
-            font_work = New Font(AppState._logMessage, 13.3)
+            font_work = New Font(AppState._fontName, 13.3)
             bitmap_work = New Bitmap(10, 10)
             graphics_work = Graphics.FromImage(bitmap_work)
 
@@ -617,7 +617,7 @@ NE2:
                 f = 13.3
                 Do
                     font2 = graphics_work.MeasureString(mojiretu_work, _
-      New Font(AppState._logMessage, f)).Width
+      New Font(AppState._fontName, f)).Width
 
                     If font2 <= font1 Then
                         AppState._fileRecords(index)._fontSize = f
@@ -648,7 +648,7 @@ NE2:
             Dim mojiretu_work As String
 
             Dim filename_kakutyosi As String = ""
-            font_work = New Font(AppState._logMessage, 12.0)
+            font_work = New Font(AppState._fontName, 12.0)
             bitmap_work = New Bitmap(10, 10)
             graphics_work = Graphics.FromImage(bitmap_work)
 
@@ -727,7 +727,7 @@ NE2:
                 f = 13.3
                 Do
                     font2 = graphics_work.MeasureString(mojiretu_work, _
-      New Font(AppState._logMessage, f)).Width
+      New Font(AppState._fontName, f)).Width
 
                     If font2 <= font1 Then
                         AppState._folderRecords(index)._fontSize = f
@@ -1741,12 +1741,12 @@ line_end:
         ' ディスクから読んだ日付の調整
         Private Sub date_sa_shori(ByRef d As Date)
             ' Used for dates read from disk and, through hiduke_sansya, from the log; fractions of
-            ' a second stay. Years beyond 3000 are shifted by _retryCount years.
+            ' a second stay. Years beyond 3000 are shifted by _yearOffset years.
             If d.Year > 3000 Then
-                d = DateAdd(DateInterval.Year, AppState._retryCount, d)
+                d = DateAdd(DateInterval.Year, AppState._yearOffset, d)
             End If
-            ' With _isPaused set, odd seconds drop by one: 12:00:07 becomes 12:00:06.
-            If AppState._isPaused And d.Second Mod 2 = 1 Then
+            ' With _evenSeconds set, odd seconds drop by one: 12:00:07 becomes 12:00:06.
+            If AppState._evenSeconds And d.Second Mod 2 = 1 Then
                 d = DateAdd(DateInterval.Second, -1, d)
             End If
         End Sub
@@ -1759,7 +1759,7 @@ line_end:
             date1 = CDate(dd)
 
             If date1.Year < 0 Then
-                date1 = DateAdd(DateInterval.Year, -AppState._retryCount, date1)
+                date1 = DateAdd(DateInterval.Year, -AppState._yearOffset, date1)
             End If
 
             date_sa_shori(date1)
