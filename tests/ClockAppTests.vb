@@ -15,8 +15,8 @@ Public Class ClockAppTests
     ' happens here, after the profile is in place.
     <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.NoInlining)>
     Private Shared Function EmptyListForm() As MainForm
-        ReDim AppSettings.Arguments(0)
-        AppSettings.Arguments(0) = ""
+        ReDim AppSettings.Entries(0)
+        AppSettings.Entries(0) = ""
         If File.Exists(AppSettings.DateListPath) Then File.Delete(AppSettings.DateListPath)
         Return New MainForm
     End Function
@@ -31,7 +31,7 @@ Public Class ClockAppTests
     End Sub
 
     Private Sub Insert(time As Date)
-        AppSettings.LastCheckTime = time
+        AppSettings.NewEntryTime = time
         Form.InsertButton.PerformClick()
     End Sub
 
@@ -62,18 +62,18 @@ Public Class ClockAppTests
         Insert(#7/7/2021 10:00:00 AM#)
         Insert(#7/7/2021 10:00:00 AM#)
         Insert(#1/1/2020 6:00:00 AM#)
-        Assert.Equal(2, AppSettings.Arguments.Length)
+        Assert.Equal(2, AppSettings.Entries.Length)
 
         Form.SortButton.PerformClick()
-        Assert.StartsWith("2020", AppSettings.Arguments(0))
+        Assert.StartsWith("2020", AppSettings.Entries(0))
         Form.SortButton.PerformClick()
-        Assert.StartsWith("2021", AppSettings.Arguments(0))
+        Assert.StartsWith("2021", AppSettings.Entries(0))
 
         Assert.Equal(1, Answering(Sub(d) Press(d, "OK"), Sub() Form.DeleteButton.PerformClick()))
-        Assert.Equal({"2021"}, AppSettings.Arguments.Select(Function(a) a.Substring(0, 4)))
+        Assert.Equal({"2021"}, AppSettings.Entries.Select(Function(a) a.Substring(0, 4)))
         Insert(#1/1/2020 6:00:00 AM#)
 
-        ReDim AppSettings.Arguments(0)
+        ReDim AppSettings.Entries(0)
         Using again As New MainForm
             again.Show()
             Assert.Equal(2, again.PathTextBox.Lines.Count(Function(l) l <> ""))
@@ -82,14 +82,14 @@ Public Class ClockAppTests
 
         ' A list of one entry, then an empty one, read back as saved.
         Answering(Sub(d) Press(d, "OK"), Sub() Form.DeleteButton.PerformClick())
-        ReDim AppSettings.Arguments(0)
+        ReDim AppSettings.Entries(0)
         Using again As New MainForm
             again.Show()
             Assert.Equal(1, again.PathTextBox.Lines.Count(Function(l) l <> ""))
             again.ModeTabs.SelectedTab = again.SettingsTab
             Answering(Sub(d) Press(d, "OK"), Sub() again.DeleteButton.PerformClick())
         End Using
-        ReDim AppSettings.Arguments(0)
+        ReDim AppSettings.Entries(0)
         Using again As New MainForm
             again.Show()
             Assert.Equal("", again.PathTextBox.Text)
@@ -100,15 +100,15 @@ Public Class ClockAppTests
     Public Sub EvenSecondModeKeepsOneEntryForTimesInTheSameTwoSeconds()
         Form.Show()
         Form.ModeTabs.SelectedTab = Form.SettingsTab
-        AppSettings.IsBackupEnabled = True
+        AppSettings.EvenSecondMode = True
         Try
             Insert(#7/7/2021 10:00:06 AM#)
             Insert(#7/7/2021 10:00:07 AM#)
         Finally
-            AppSettings.IsBackupEnabled = False
+            AppSettings.EvenSecondMode = False
         End Try
 
-        Assert.Equal({"2021/07/07(水) 10:00:06"}, AppSettings.Arguments)
+        Assert.Equal({"2021/07/07(水) 10:00:06"}, AppSettings.Entries)
     End Sub
 
     <Fact>
@@ -119,7 +119,7 @@ Public Class ClockAppTests
             WriteList("2021/07/07(Wed) 10:00:00")
             Form.Show()
 
-            Assert.Equal({"2021/07/07(Wed) 10:00:00"}, AppSettings.Arguments)
+            Assert.Equal({"2021/07/07(Wed) 10:00:00"}, AppSettings.Entries)
         Finally
             Threading.Thread.CurrentThread.CurrentCulture = saved
         End Try
@@ -136,10 +136,10 @@ Public Class ClockAppTests
         Assert.Equal(1, Answering(Sub(d) Press(d, "No"), Sub() Form.ResetButton.PerformClick()))
         Assert.Equal("", Form.PathTextBox.Text)
         Answering(Sub(d) Press(d, "Yes"), Sub() Form.ResetButton.PerformClick())
-        Assert.Equal(10, AppSettings.Arguments.Length)
+        Assert.Equal(10, AppSettings.Entries.Length)
         Assert.Equal(10, File.ReadAllLines(AppSettings.DateListPath).Length - 3)
         Form.SortButton.PerformClick()
-        Assert.Equal(AppSettings.Arguments.OrderBy(Function(a) a), AppSettings.Arguments)
+        Assert.Equal(AppSettings.Entries.OrderBy(Function(a) a), AppSettings.Entries)
     End Sub
 
     <Fact>
@@ -150,8 +150,8 @@ Public Class ClockAppTests
             Insert(#1/1/2020#.AddDays(i))
         Next
 
-        Assert.Equal(21, AppSettings.Arguments.Length)
-        Assert.StartsWith("2020/01/02(", AppSettings.Arguments(0))
+        Assert.Equal(21, AppSettings.Entries.Length)
+        Assert.StartsWith("2020/01/02(", AppSettings.Entries(0))
     End Sub
 
     <Fact>
@@ -159,8 +159,8 @@ Public Class ClockAppTests
         WriteList("not a date", "2021/07/07(水) 10:00:00")
         Form.Show()
 
-        Assert.StartsWith("2020/01/01(", AppSettings.Arguments(0))
-        Assert.EndsWith(") 10:00:00", AppSettings.Arguments(0))
+        Assert.StartsWith("2020/01/01(", AppSettings.Entries(0))
+        Assert.EndsWith(") 10:00:00", AppSettings.Entries(0))
     End Sub
 
     <Fact>

@@ -58,7 +58,7 @@ Friend Module AppSettings
     Public ItemCount As Integer
     Public ErrorCount As Integer
     Public RetryCount As Integer
-    Public LastCheckTime As Date
+    Public NewEntryTime As Date
     Public StatusWaiting As String = "待機"
     Public PendingPath As String = ""
     Public SelectedPath As String = ""
@@ -79,11 +79,11 @@ Friend Module AppSettings
     Public IsLocked As Boolean = False
     Public HasChanges As Boolean = False
     Public ListBanner As String
-    Public IsBackupEnabled As Boolean = False
+    Public EvenSecondMode As Boolean = False
     ''' <summary>
     ''' Set by DateSettingsFile.Initialize only when it had to create the folder.
     ''' </summary>
     Public CreatedDataFolder As Boolean = False
     Public ShowStartup As Boolean = True
-    Public Arguments(0) As String
+    Public Entries(0) As String
 End Module

@@ -20,40 +20,40 @@ Partial Public Class MainForm
         Dim caretIndex, evenSecond As Integer
         Dim roundedTime As DateTime
 
-        If AppSettings.IsBackupEnabled Then
-            evenSecond = AppSettings.LastCheckTime.Second
-            ' This rounds down to an even second, e.g. 7 becomes Int(3.5) * 2 = 6. LastCheckTime
+        If AppSettings.EvenSecondMode Then
+            evenSecond = AppSettings.NewEntryTime.Second
+            ' This rounds down to an even second, e.g. 7 becomes Int(3.5) * 2 = 6. NewEntryTime
             ' is updated so it matches the stored entry.
             evenSecond = CInt(Int(evenSecond / 2) * 2)
-            roundedTime = New DateTime(AppSettings.LastCheckTime.Year, AppSettings.LastCheckTime.Month, AppSettings.LastCheckTime.Day, AppSettings.LastCheckTime.Hour, AppSettings.LastCheckTime.Minute, evenSecond)
-            AppSettings.LastCheckTime = roundedTime
+            roundedTime = New DateTime(AppSettings.NewEntryTime.Year, AppSettings.NewEntryTime.Month, AppSettings.NewEntryTime.Day, AppSettings.NewEntryTime.Hour, AppSettings.NewEntryTime.Minute, evenSecond)
+            AppSettings.NewEntryTime = roundedTime
         End If
         ' ContainsCurrentEntry also sets _currentLine to the matching line. Duplicates are
         ' compared at one-second resolution through the formatted text, after the rounding.
         If ContainsCurrentEntry() Then Return
 
-        entry = FormatEntry(AppSettings.LastCheckTime)
+        entry = FormatEntry(AppSettings.NewEntryTime)
         lineIndex = 0
 
         ' A single empty slot is the empty-list marker that ResetEntries and DeleteCurrentEntry
         ' leave, so it is overwritten rather than appended to.
-        If AppSettings.Arguments.Length = 1 And AppSettings.Arguments(0) = "" Then
-            AppSettings.Arguments(0) = entry
+        If AppSettings.Entries.Length = 1 And AppSettings.Entries(0) = "" Then
+            AppSettings.Entries(0) = entry
         Else
             ' The list grows while it holds 20 or fewer entries, so it caps at 21. After that the
             ' oldest entry (index 0) is shifted out, and the new one goes to index 20.
-            If AppSettings.Arguments.Length <= 20 Then
-                lastIndex = CInt(AppSettings.Arguments.Length) - 1
-                ReDim Preserve AppSettings.Arguments(lastIndex + 1)
-                AppSettings.Arguments(lastIndex + 1) = entry
+            If AppSettings.Entries.Length <= 20 Then
+                lastIndex = CInt(AppSettings.Entries.Length) - 1
+                ReDim Preserve AppSettings.Entries(lastIndex + 1)
+                AppSettings.Entries(lastIndex + 1) = entry
                 lineIndex = lastIndex + 1
             Else
-                shiftLast = CInt(AppSettings.Arguments.Length) - 1
+                shiftLast = CInt(AppSettings.Entries.Length) - 1
                 For j As Integer = 0 To shiftLast - 1
-                    AppSettings.Arguments(j) = AppSettings.Arguments(j + 1)
+                    AppSettings.Entries(j) = AppSettings.Entries(j + 1)
                 Next
 
-                AppSettings.Arguments(shiftLast) = entry
+                AppSettings.Entries(shiftLast) = entry
                 lineIndex = shiftLast
             End If
         End If
@@ -62,8 +62,8 @@ Partial Public Class MainForm
 
         ' Every entry, including the last, ends with CRLF, so textbox line n is array index n. The
         ' caret placement relies on this.
-        For j As Integer = 0 To CInt(AppSettings.Arguments.Length) - 1
-            listText = listText & AppSettings.Arguments(j) & vbCrLf
+        For j As Integer = 0 To CInt(AppSettings.Entries.Length) - 1
+            listText = listText & AppSettings.Entries(j) & vbCrLf
         Next
         Me.PathTextBox.Text = listText
 
@@ -102,30 +102,30 @@ Partial Public Class MainForm
             _currentLine = lineIndex
         End If
 
-        lastIndex = CInt(AppSettings.Arguments.Length) - 1
+        lastIndex = CInt(AppSettings.Entries.Length) - 1
         ' Removing the only entry leaves one empty slot, the empty-list marker, saves it and
         ' returns here.
         If lastIndex = 0 Then
-            AppSettings.Arguments(0) = ""
+            AppSettings.Entries(0) = ""
             Me.PathTextBox.Text = ""
             SaveToFile()
             Return
         End If
 
         If _currentLine = lastIndex Then
-            ReDim Preserve AppSettings.Arguments(lastIndex - 1)
+            ReDim Preserve AppSettings.Entries(lastIndex - 1)
         Else
             ' Later entries move down over the removed slot, then the array shrinks by one.
             For j As Integer = _currentLine To lastIndex - 1
-                AppSettings.Arguments(j) = AppSettings.Arguments(j + 1)
+                AppSettings.Entries(j) = AppSettings.Entries(j + 1)
             Next
 
-            ReDim Preserve AppSettings.Arguments(lastIndex - 1)
+            ReDim Preserve AppSettings.Entries(lastIndex - 1)
         End If
 
         listText = ""
-        For j As Integer = 0 To CInt(AppSettings.Arguments.Length) - 1
-            listText = listText & AppSettings.Arguments(j) & vbCrLf
+        For j As Integer = 0 To CInt(AppSettings.Entries.Length) - 1
+            listText = listText & AppSettings.Entries(j) & vbCrLf
         Next
 
         Me.PathTextBox.Text = listText
@@ -133,19 +133,19 @@ Partial Public Class MainForm
 
         If lastIndex = 1 Then
             _currentLine = 0
-            _currentLineText = AppSettings.Arguments(0)
-        ElseIf lastIndex = CInt(AppSettings.Arguments.Length) - 1 Then
+            _currentLineText = AppSettings.Entries(0)
+        ElseIf lastIndex = CInt(AppSettings.Entries.Length) - 1 Then
             _currentLine = lastIndex - 1
-            _currentLineText = AppSettings.Arguments(lastIndex - 1)
-        ElseIf lastIndex - 1 = CInt(AppSettings.Arguments.Length) - 1 Then
+            _currentLineText = AppSettings.Entries(lastIndex - 1)
+        ElseIf lastIndex - 1 = CInt(AppSettings.Entries.Length) - 1 Then
             _currentLine = lastIndex - 1
-            _currentLineText = AppSettings.Arguments(lastIndex - 1)
-        ElseIf lastIndex >= 2 And lastIndex < CInt(AppSettings.Arguments.Length) - 1 Then
+            _currentLineText = AppSettings.Entries(lastIndex - 1)
+        ElseIf lastIndex >= 2 And lastIndex < CInt(AppSettings.Entries.Length) - 1 Then
             _currentLine = lastIndex
-            _currentLineText = AppSettings.Arguments(lastIndex)
+            _currentLineText = AppSettings.Entries(lastIndex)
         ElseIf lastIndex = _currentLine Then
             _currentLine = lastIndex - 1
-            _currentLineText = AppSettings.Arguments(lastIndex - 1)
+            _currentLineText = AppSettings.Entries(lastIndex - 1)
             MsgBox("ここおかしいので後で見直す")
         End If
 
@@ -168,12 +168,12 @@ Partial Public Class MainForm
 
     Private Function ContainsCurrentEntry() As Boolean
         Dim entry As String
-        entry = FormatEntry(AppSettings.LastCheckTime)
+        entry = FormatEntry(AppSettings.NewEntryTime)
 
-        If AppSettings.Arguments.Length = 0 Then Return False
+        If AppSettings.Entries.Length = 0 Then Return False
 
-        For j As Integer = 0 To CInt(AppSettings.Arguments.Length) - 1
-            If AppSettings.Arguments(j) = entry Then
+        For j As Integer = 0 To CInt(AppSettings.Entries.Length) - 1
+            If AppSettings.Entries(j) = entry Then
                 _currentLine = j
                 Return True
             End If
@@ -233,7 +233,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub LoadFileTimes()
-        AppSettings.LastCheckTime = System.IO.File.GetLastWriteTime(_droppedPath)
+        AppSettings.NewEntryTime = System.IO.File.GetLastWriteTime(_droppedPath)
     End Sub
 
     Private Sub HandleDragEnter(ByVal sender As Object, ByVal e As DragEventArgs) Handles PathTextBox.DragEnter
@@ -251,11 +251,11 @@ Partial Public Class MainForm
         Me.PathTextBox.Focus()
     End Sub
 
-    Private Sub HandleReservedA(ByVal sender As Object, ByVal e As EventArgs) Handles PathTextBox.TextChanged
+    Private Sub HandlePathTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles PathTextBox.TextChanged
 
     End Sub
 
-    Private Sub HandleReservedB(ByVal sender As Object, ByVal e As EventArgs) Handles DropPictureBox.Click
+    Private Sub HandleClockClick(ByVal sender As Object, ByVal e As EventArgs) Handles DropPictureBox.Click
         Using clock As New ClockForm
             clock.Hour = Hour12
             clock.Minute = Minute
@@ -298,73 +298,73 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub SortEntries(ByVal sender As Object, ByVal e As EventArgs) Handles SortButton.Click
-        If AppSettings.Arguments.Length <= 1 Then Return
+        If AppSettings.Entries.Length <= 1 Then Return
         Dim ascending As Boolean
-        Dim lastIndex As Integer = AppSettings.Arguments.Length - 1
+        Dim lastIndex As Integer = AppSettings.Entries.Length - 1
         ascending = True
         ' This is captured before sorting, so _currentLine must index an existing entry here.
-        Dim selectedEntry As String = AppSettings.Arguments(_currentLine)
+        Dim selectedEntry As String = AppSettings.Entries(_currentLine)
 
 
         ' _firstEntry always holds the smallest and _lastEntry the largest value from the previous
         ' sort. If the list still runs smallest-to-largest it is sorted descending; otherwise
         ' ascending. Each click therefore toggles the order.
-        If AppSettings.Arguments(0) = _firstEntry And AppSettings.Arguments(lastIndex) = _lastEntry Then
+        If AppSettings.Entries(0) = _firstEntry And AppSettings.Entries(lastIndex) = _lastEntry Then
             ascending = False
-        ElseIf AppSettings.Arguments(lastIndex) = _firstEntry And AppSettings.Arguments(0) = _lastEntry Then
+        ElseIf AppSettings.Entries(lastIndex) = _firstEntry And AppSettings.Entries(0) = _lastEntry Then
             ascending = True
         End If
 
 
         If ascending Then
-            For j As Integer = 0 To CInt(AppSettings.Arguments.Length) - 1
-                For k As Integer = 0 To CInt(AppSettings.Arguments.Length) - 1 - 1
+            For j As Integer = 0 To CInt(AppSettings.Entries.Length) - 1
+                For k As Integer = 0 To CInt(AppSettings.Entries.Length) - 1 - 1
                     Dim l As Integer = k + 1
-                    Dim leftEntry As String = AppSettings.Arguments(k)
-                    Dim rightEntry As String = AppSettings.Arguments(l)
+                    Dim leftEntry As String = AppSettings.Entries(k)
+                    Dim rightEntry As String = AppSettings.Entries(l)
                     ' The zero-padded year-first layout makes text order match time order, because
                     ' the weekday field only differs when the date already does.
                     If leftEntry > rightEntry Then
-                        AppSettings.Arguments(k) = rightEntry
-                        AppSettings.Arguments(l) = leftEntry
+                        AppSettings.Entries(k) = rightEntry
+                        AppSettings.Entries(l) = leftEntry
                     End If
                 Next
             Next
         Else
-            For j As Integer = 0 To CInt(AppSettings.Arguments.Length) - 1
-                For k As Integer = 0 To CInt(AppSettings.Arguments.Length) - 1 - 1
+            For j As Integer = 0 To CInt(AppSettings.Entries.Length) - 1
+                For k As Integer = 0 To CInt(AppSettings.Entries.Length) - 1 - 1
                     Dim l As Integer = k + 1
-                    Dim leftEntry As String = AppSettings.Arguments(k)
-                    Dim rightEntry As String = AppSettings.Arguments(l)
+                    Dim leftEntry As String = AppSettings.Entries(k)
+                    Dim rightEntry As String = AppSettings.Entries(l)
                     If leftEntry < rightEntry Then
-                        AppSettings.Arguments(k) = rightEntry
-                        AppSettings.Arguments(l) = leftEntry
+                        AppSettings.Entries(k) = rightEntry
+                        AppSettings.Entries(l) = leftEntry
                     End If
                 Next
             Next
         End If
 
         Dim listText As String = ""
-        For j As Integer = 0 To CInt(AppSettings.Arguments.Length) - 1
-            listText = listText & AppSettings.Arguments(j) & vbCrLf
+        For j As Integer = 0 To CInt(AppSettings.Entries.Length) - 1
+            listText = listText & AppSettings.Entries(j) & vbCrLf
         Next
         Me.PathTextBox.Text = listText
 
         If ascending Then
-            _firstEntry = AppSettings.Arguments(0)
-            _lastEntry = AppSettings.Arguments(lastIndex)
+            _firstEntry = AppSettings.Entries(0)
+            _lastEntry = AppSettings.Entries(lastIndex)
         Else
-            _firstEntry = AppSettings.Arguments(lastIndex)
-            _lastEntry = AppSettings.Arguments(0)
+            _firstEntry = AppSettings.Entries(lastIndex)
+            _lastEntry = AppSettings.Entries(0)
         End If
 
 
-        For j As Integer = 0 To CInt(AppSettings.Arguments.Length) - 1
-            If _currentLineText = AppSettings.Arguments(j) Then
+        For j As Integer = 0 To CInt(AppSettings.Entries.Length) - 1
+            If _currentLineText = AppSettings.Entries(j) Then
                 _currentLine = j
                 ' Setting j past its upper bound ends the loop after the first match.
                 j = 10000
-            ElseIf selectedEntry = AppSettings.Arguments(j) Then
+            ElseIf selectedEntry = AppSettings.Entries(j) Then
                 _currentLine = j
                 j = 10000
             End If
@@ -372,8 +372,8 @@ Partial Public Class MainForm
 
         ' This keeps the selected line within the list so GetFirstCharIndexFromLine gets a valid
         ' line.
-        If _currentLine >= CInt(AppSettings.Arguments.Length) - 1 Then
-            _currentLine = CInt(AppSettings.Arguments.Length) - 1
+        If _currentLine >= CInt(AppSettings.Entries.Length) - 1 Then
+            _currentLine = CInt(AppSettings.Entries.Length) - 1
         End If
 
         Dim caretIndex As Integer
@@ -426,7 +426,7 @@ Partial Public Class MainForm
             minuteText = Mid(entry, weekdayEnd + 5, 2)
             secondText = Mid(entry, weekdayEnd + 8, 2)
 
-            If AppSettings.IsBackupEnabled Then
+            If AppSettings.EvenSecondMode Then
                 evenSecond = CInt(Val(secondText))
                 evenSecond = CInt(Int(evenSecond / 2) * 2)
                 secondText = Microsoft.VisualBasic.Right("00" & evenSecond.ToString, 2)
@@ -447,7 +447,7 @@ Partial Public Class MainForm
 
     Private Sub LoadSampleEntries()
         ' Room for 21 slots is reserved; the array is trimmed to the 10 filled ones below.
-        ReDim Preserve AppSettings.Arguments(20)
+        ReDim Preserve AppSettings.Entries(20)
 
         Dim dayNow, monthNow, lastYear, secondNow As Integer
 
@@ -471,52 +471,52 @@ Partial Public Class MainForm
 
         entryTime = New DateTime(thisYear, 1, 1, 6, 0, 0)
         index = index + 1
-        AppSettings.Arguments(index) = FormatEntry(entryTime)
+        AppSettings.Entries(index) = FormatEntry(entryTime)
 
         entryTime = New DateTime(thisYear, 4, 1, 10, 0, 0)
         index = index + 1
-        AppSettings.Arguments(index) = FormatEntry(entryTime)
+        AppSettings.Entries(index) = FormatEntry(entryTime)
 
         entryTime = New DateTime(thisYear, 8, 15, 12, 45, 0)
         index = index + 1
-        AppSettings.Arguments(index) = FormatEntry(entryTime)
+        AppSettings.Entries(index) = FormatEntry(entryTime)
 
         entryTime = New DateTime(lastYear, 12, 25, 20, 30, 0)
         index = index + 1
-        AppSettings.Arguments(index) = FormatEntry(entryTime)
+        AppSettings.Entries(index) = FormatEntry(entryTime)
 
         entryTime = New DateTime(lastYear, 12, 31, 23, 50, 30)
         index = index + 1
-        AppSettings.Arguments(index) = FormatEntry(entryTime)
+        AppSettings.Entries(index) = FormatEntry(entryTime)
 
 
 
         entryTime = baseTime
         index = index + 1
-        AppSettings.Arguments(index) = FormatEntry(entryTime)
+        AppSettings.Entries(index) = FormatEntry(entryTime)
 
         entryTime = DateAdd(DateInterval.Hour, -1, baseTime)
         index = index + 1
-        AppSettings.Arguments(index) = FormatEntry(entryTime)
+        AppSettings.Entries(index) = FormatEntry(entryTime)
 
         entryTime = DateAdd(DateInterval.Day, -1, baseTime)
         index = index + 1
-        AppSettings.Arguments(index) = FormatEntry(entryTime)
+        AppSettings.Entries(index) = FormatEntry(entryTime)
 
         entryTime = DateAdd(DateInterval.Day, -7, baseTime)
         index = index + 1
-        AppSettings.Arguments(index) = FormatEntry(entryTime)
+        AppSettings.Entries(index) = FormatEntry(entryTime)
 
         ' DateAdd by month clamps to the last valid day, e.g. March 31 gives the end of February.
         entryTime = DateAdd(DateInterval.Month, -1, baseTime)
         index = index + 1
-        AppSettings.Arguments(index) = FormatEntry(entryTime)
+        AppSettings.Entries(index) = FormatEntry(entryTime)
 
-        ReDim Preserve AppSettings.Arguments(index)
+        ReDim Preserve AppSettings.Entries(index)
 
         Dim listText As String = ""
-        For j As Integer = 0 To CInt(AppSettings.Arguments.Length) - 1
-            listText = listText & AppSettings.Arguments(j) & vbCrLf
+        For j As Integer = 0 To CInt(AppSettings.Entries.Length) - 1
+            listText = listText & AppSettings.Entries(j) & vbCrLf
         Next
 
         Me.PathTextBox.Text = listText
@@ -529,7 +529,7 @@ Partial Public Class MainForm
         Dim count As Integer
         ' Despite the name, count holds a last index, matching what SaveToFile writes, so the loop
         ' reads up to count + 1 entry lines.
-        count = CInt(AppSettings.Arguments.Length) - 1
+        count = CInt(AppSettings.Entries.Length) - 1
         Dim fileNumber As Integer = FreeFile()
         FileOpen(fileNumber, AppSettings.DateListPath, OpenMode.Input)
 
@@ -553,12 +553,12 @@ Partial Public Class MainForm
                         Exit For
                     End If
                     ' Each line is parsed and reformatted, so the weekday is recomputed and, with
-                    ' IsBackupEnabled, seconds are rounded down to even on load.
+                    ' EvenSecondMode, seconds are rounded down to even on load.
                     entryTime = ParseEntry(fileLine)
                     ' The array grows one slot per line read, so stopping early at "end" leaves it
                     ' sized to the entries actually present.
-                    ReDim Preserve AppSettings.Arguments(j)
-                    AppSettings.Arguments(j) = FormatEntry(entryTime)
+                    ReDim Preserve AppSettings.Entries(j)
+                    AppSettings.Entries(j) = FormatEntry(entryTime)
                 Next
             End If
         End If
@@ -566,18 +566,18 @@ Partial Public Class MainForm
         ' An empty first slot is the empty-list marker and shows as an empty box.
         FileClose(fileNumber)
         Dim listText As String = ""
-        If AppSettings.Arguments.Length < 1 Then
+        If AppSettings.Entries.Length < 1 Then
             Return
         End If
 
-        If AppSettings.Arguments(0) = "" Then
+        If AppSettings.Entries(0) = "" Then
             Me.PathTextBox.Text = ""
             Return
         End If
 
 
-        For j As Integer = 0 To CInt(AppSettings.Arguments.Length) - 1
-            listText = listText & AppSettings.Arguments(j) & vbCrLf
+        For j As Integer = 0 To CInt(AppSettings.Entries.Length) - 1
+            listText = listText & AppSettings.Entries(j) & vbCrLf
         Next
 
         Me.PathTextBox.Text = listText
@@ -590,7 +590,7 @@ Partial Public Class MainForm
         End If
 
         Dim lastIndex As Integer
-        lastIndex = CInt(AppSettings.Arguments.Length) - 1
+        lastIndex = CInt(AppSettings.Entries.Length) - 1
         Dim fileNumber As Integer = FreeFile()
         FileOpen(fileNumber, AppSettings.DateListPath, OpenMode.Output)
         PrintLine(fileNumber, AppSettings.SettingsBanner)
@@ -598,7 +598,7 @@ Partial Public Class MainForm
         ' inclusive loop bound. An empty list writes 0 and one blank line.
         PrintLine(fileNumber, lastIndex)
         For j As Integer = 0 To lastIndex
-            PrintLine(fileNumber, AppSettings.Arguments(j))
+            PrintLine(fileNumber, AppSettings.Entries(j))
         Next
 
         PrintLine(fileNumber, "end")
@@ -610,8 +610,8 @@ Partial Public Class MainForm
     Private Sub ResetEntries(ByVal sender As Object, ByVal e As EventArgs) Handles ResetButton.Click
         ' One empty slot is left as the empty-list marker rather than a zero-length array, which
         ' the insert and delete paths expect.
-        ReDim AppSettings.Arguments(0)
-        AppSettings.Arguments(0) = ""
+        ReDim AppSettings.Entries(0)
+        AppSettings.Entries(0) = ""
         ' Index 0 exists in the empty list and in the sample list alike, as SortEntries needs.
         _currentLine = 0
 
@@ -773,7 +773,7 @@ Partial Public Class MainForm
         Dim settingsFile As New DateSettingsFile
         settingsFile.Initialize()
         LoadFromFile()
-        HandleFormLoad(sender, e)
+        HandleTodayClick(sender, e)
         AdjustLayout()
     End Sub
 
@@ -792,7 +792,7 @@ Partial Public Class MainForm
         Me.DropPictureBox.Refresh()
     End Sub
 
-    Private Sub HandleFormLoad(ByVal sender As Object, ByVal e As EventArgs) Handles TodayButton.Click
+    Private Sub HandleTodayClick(ByVal sender As Object, ByVal e As EventArgs) Handles TodayButton.Click
         _selectedYear = Now.Year
         _selectedMonth = Now.Month
         _selectedDay = Now.Day

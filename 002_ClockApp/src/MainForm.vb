@@ -399,14 +399,14 @@ Partial Public Class MainForm
         RepaintCounter = 0
     End Sub
 
-    Private Sub OnTimerTick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles InsertButton.Click
+    Private Sub OnInsertClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles InsertButton.Click
         ' The entry is inserted only when absent, so repeated clicks add no duplicate.
         If Not ContainsCurrentEntry() Then
             InsertCurrentEntry()
         End If
     End Sub
 
-    Private Sub OnTimerStart(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteButton.Click
+    Private Sub OnDeleteClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteButton.Click
         DeleteCurrentEntry()
     End Sub
 End Class
