@@ -44,16 +44,16 @@ Partial Public Class DateSettingsFile
 
 	Public Sub WriteDefaultFile()
 
-		Dim blah As Integer
+		Dim fileNumber As Integer
 		Work1 = 10
 		Work2 = 200
 		Work3 = 3333
 		Work4 = 44444
 		WorkText = "T E S T  D A T A"
 
-		blah = FreeFile()
-		FileOpen(blah, DataFileName, OpenMode.Output)
-		PrintLine(blah, CNSHead)
+		fileNumber = FreeFile()
+		FileOpen(fileNumber, DataFileName, OpenMode.Output)
+		PrintLine(fileNumber, CNSHead)
 
 		YearValue = StartTime.Year
 		MonthValue = StartTime.Month
@@ -61,7 +61,7 @@ Partial Public Class DateSettingsFile
 		HourValue = StartTime.Hour
 		MinuteValue = StartTime.Minute
 		SecondValue = StartTime.Second
-		PrintLine(blah, YearValue & "," & MonthValue & "," & DayValue & "," & HourValue & "," & MinuteValue & "," & SecondValue)
+		PrintLine(fileNumber, YearValue & "," & MonthValue & "," & DayValue & "," & HourValue & "," & MinuteValue & "," & SecondValue)
 
 		YearValue = ChangedDate.Year
 		MonthValue = ChangedDate.Month
@@ -69,25 +69,25 @@ Partial Public Class DateSettingsFile
 		HourValue = ChangedDate.Hour
 		MinuteValue = ChangedDate.Minute
 		SecondValue = ChangedDate.Second
-		PrintLine(blah, YearValue & "," & MonthValue & "," & DayValue & "," & HourValue & "," & MinuteValue & "," & SecondValue)
+		PrintLine(fileNumber, YearValue & "," & MonthValue & "," & DayValue & "," & HourValue & "," & MinuteValue & "," & SecondValue)
 
-		PrintLine(blah, DisplayColumns)
-		PrintLine(blah, WeekStart)
-		PrintLine(blah, ShowConfirm)
-		PrintLine(blah, RowsPerPage)
-		PrintLine(blah, MaxEntries)
-		PrintLine(blah, SortOrder)
-		PrintLine(blah, FileVersion)
-		PrintLine(blah, ViewMode)
-		PrintLine(blah, DayMarker)
-		PrintLine(blah, AutoSave)
-		PrintLine(blah, RetentionDays)
-		PrintLine(blah, CNSEnd)
+		PrintLine(fileNumber, DisplayColumns)
+		PrintLine(fileNumber, WeekStart)
+		PrintLine(fileNumber, ShowConfirm)
+		PrintLine(fileNumber, RowsPerPage)
+		PrintLine(fileNumber, MaxEntries)
+		PrintLine(fileNumber, SortOrder)
+		PrintLine(fileNumber, FileVersion)
+		PrintLine(fileNumber, ViewMode)
+		PrintLine(fileNumber, DayMarker)
+		PrintLine(fileNumber, AutoSave)
+		PrintLine(fileNumber, RetentionDays)
+		PrintLine(fileNumber, CNSEnd)
 		' The check reads only this count; the trailing 0 is never read.
-		PrintLine(blah, LineCount)
-		PrintLine(blah, 0)
+		PrintLine(fileNumber, LineCount)
+		PrintLine(fileNumber, 0)
 
-		FileClose(blah)
+		FileClose(fileNumber)
 
 		OnFileWritten()
 	End Sub
@@ -99,18 +99,18 @@ Partial Public Class DateSettingsFile
 	''' </summary>
 	Private Sub CNSFileOpen()
 		Dim CNSreadwork As Integer
-		Dim xm As Integer
+		Dim fileNumber As Integer
 		Dim CNReadstr As String
 		Dim w As Integer
 
 		Do
-			xm = FreeFile()
-			FileOpen(xm, DataFileName, OpenMode.Input)
+			fileNumber = FreeFile()
+			FileOpen(fileNumber, DataFileName, OpenMode.Input)
 			' A file cut short before its count reads past its end and is rebuilt like a bad count.
 			Try
-				Input(xm, CNReadstr)
+				Input(fileNumber, CNReadstr)
 				If CNReadstr <> CNSHead Then
-					CheckResult = 1
+					CheckResult = LoadStatus.HeaderMismatch
 				Else
 					'****************
 					'前設定行数検出
@@ -119,27 +119,27 @@ Partial Public Class DateSettingsFile
 					' Counts each item Input returns after the header, end marker included; Input
 					' splits on commas, so a date line adds six.
 					While CNReadstr <> CNSEnd
-						Input(xm, CNReadstr)
+						Input(fileNumber, CNReadstr)
 						w += 1
 					End While
-					Input(xm, CNReadstr)
+					Input(fileNumber, CNReadstr)
 					CNSreadwork = CInt(Val(CNReadstr))
 					' A stored count outside 0 to 199 fails before any comparison.
 					If CNSreadwork < 0 Or CNSreadwork >= 200 Then
-						CheckResult = 2
+						CheckResult = LoadStatus.CountMismatch
 					Else
 						If CNSreadwork <> w Then
-							CheckResult = 2
+							CheckResult = LoadStatus.CountMismatch
 						Else
-							CheckResult = 0
+							CheckResult = LoadStatus.Ok
 						End If
 					End If
 				End If
 			Catch ex As System.IO.EndOfStreamException
-				CheckResult = 2
+				CheckResult = LoadStatus.CountMismatch
 			End Try
-			FileClose(xm)
-			If CheckResult = 0 Then
+			FileClose(fileNumber)
+			If CheckResult = LoadStatus.Ok Then
 				LineCount = w
 				Exit Sub
 			End If
