@@ -78,7 +78,6 @@ Public Class ResetWindow
             If Entry.Length = 0 Then
                 Call Directory.Delete(DirTrim)
             End If
-        Else
         End If
 
         Dim LNKファイル As String = System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\日付変更.lnk"
@@ -104,7 +103,6 @@ Public Class ResetWindow
         ResetTimer.Enabled = True
 
         MsgBox("日付変更の設定をリセットしました")
-        End
         End
     End Sub
 
