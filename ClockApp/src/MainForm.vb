@@ -132,8 +132,6 @@ Partial Public Class MainForm
         Dim ampmSize As Object
         Dim ampmText As String = "ＡＭ ＰＭ"
         ampmSize = e.Graphics.MeasureString(ampmText, middleFont)
-        Dim ampmSize2 As Object
-        Dim ampmText2 As String
         Dim fillBrush As SolidBrush
         Dim textBrush As SolidBrush
         Dim halfWidth As Integer
@@ -197,15 +195,13 @@ Partial Public Class MainForm
 
         ' The AM PM text is drawn again after the hands, outlined in white by one-pixel offsets,
         ' so no hand hides it.
-        ampmText2 = "ＡＭ ＰＭ"
-        ampmSize2 = e.Graphics.MeasureString(ampmText2, middleFont)
-        x1 = centerX - ampmSize2.Width / 2
-        y1 = centerY - ampmSize2.Height
-        e.Graphics.DrawString(ampmText2, middleFont, Brushes.White, x1 - 1, y1 - 0)
-        e.Graphics.DrawString(ampmText2, middleFont, Brushes.White, x1 + 1, y1 - 0)
-        e.Graphics.DrawString(ampmText2, middleFont, Brushes.White, x1 - 0, y1 - 1)
-        e.Graphics.DrawString(ampmText2, middleFont, Brushes.White, x1 - 0, y1 + 1)
-        e.Graphics.DrawString(ampmText2, middleFont, Brushes.Black, x1, y1)
+        x1 = centerX - ampmSize.Width / 2
+        y1 = centerY - ampmSize.Height
+        e.Graphics.DrawString(ampmText, middleFont, Brushes.White, x1 - 1, y1 - 0)
+        e.Graphics.DrawString(ampmText, middleFont, Brushes.White, x1 + 1, y1 - 0)
+        e.Graphics.DrawString(ampmText, middleFont, Brushes.White, x1 - 0, y1 - 1)
+        e.Graphics.DrawString(ampmText, middleFont, Brushes.White, x1 - 0, y1 + 1)
+        e.Graphics.DrawString(ampmText, middleFont, Brushes.Black, x1, y1)
 
         ' Adding 12 for PM gives 24-hour text. Hour12 0 shows 12 in the afternoon and 00 in the
         ' morning.
